@@ -447,6 +447,35 @@ Partial Public Class DalderixClient
         MenuItem62.Checked = False
         MenuItem63.Checked = False
     End Function
+
+    Private Const IOCTL_HAL_GET_DEVICEID As Integer = &H1010054
+
+    ''' <summary>
+    ''' Reads the DEVICE_ID record through KernelIoControl, retrying with the size it asks for, and
+    ''' returns the preset ID's bytes in hex, "-", then the platform ID's bytes in hex.
+    ''' </summary>
+    Private Function GetDeviceID() As String
+        Dim OutBuff(19) As Byte
+        Dim dwOutBytes As Integer
+        BitConverter.GetBytes(OutBuff.Length).CopyTo(OutBuff, 0)
+        Do Until KernelIoControl(IOCTL_HAL_GET_DEVICEID, IntPtr.Zero, 0, OutBuff, OutBuff.Length, dwOutBytes)
+            If System.Runtime.InteropServices.Marshal.GetLastWin32Error() <> ERROR_INSUFFICIENT_BUFFER Then
+                Throw New System.ComponentModel.Win32Exception(ERROR_NOT_SUPPORTED)
+            End If
+            ReDim OutBuff(BitConverter.ToInt32(OutBuff, 0) - 1)
+            BitConverter.GetBytes(OutBuff.Length).CopyTo(OutBuff, 0)
+        Loop
+        Dim PresetID As String = BitConverter.ToString(OutBuff, BitConverter.ToInt32(OutBuff, 4), BitConverter.ToInt32(OutBuff, 8))
+        Dim PlatformID As String = BitConverter.ToString(OutBuff, BitConverter.ToInt32(OutBuff, 12), BitConverter.ToInt32(OutBuff, 16))
+        Return PresetID.Replace("-", "") & "-" & PlatformID.Replace("-", "")
+    End Function
+
+    ''' <summary>
+    ''' The picture under the main screen's boxes: a blank one of PictureBox1's size.
+    ''' </summary>
+    Private Function MakeBitmap6(ByVal S1 As String) As Bitmap
+        Return New Bitmap(PictureBox1.Width, PictureBox1.Height)
+    End Function
 #End Region
 
 End Class

@@ -119,8 +119,8 @@ Partial Public Class DalderixClient
                 MenuItem56.Text = "フランス語"
                 MenuItem57.Text = "ドイツ語"
                 MenuItem58.Text = "イタリア語"
-                MenuItem59.Text = "ポルトガル語"
-                MenuItem60.Text = "スペイン語"
+                MenuItem59.Text = "スペイン語"
+                MenuItem60.Text = "ポルトガル語"
                 MenuItem61.Text = "日本語"
                 MenuItem62.Text = "中国語（繁体）"
                 MenuItem63.Text = "中国語（簡体）"
@@ -129,8 +129,8 @@ Partial Public Class DalderixClient
                 MenuItem56.Text = "法文"
                 MenuItem57.Text = "德文"
                 MenuItem58.Text = "義大利文"
-                MenuItem59.Text = "葡萄牙文"
-                MenuItem60.Text = "西班牙文"
+                MenuItem59.Text = "西班牙文"
+                MenuItem60.Text = "葡萄牙文"
                 MenuItem61.Text = "日文"
                 MenuItem62.Text = "繁體中文"
                 MenuItem63.Text = "簡體中文"
@@ -139,8 +139,8 @@ Partial Public Class DalderixClient
                 MenuItem56.Text = "法文"
                 MenuItem57.Text = "德文"
                 MenuItem58.Text = "意大利语"
-                MenuItem59.Text = "葡萄牙语"
-                MenuItem60.Text = "西班牙文"
+                MenuItem59.Text = "西班牙文"
+                MenuItem60.Text = "葡萄牙语"
                 MenuItem61.Text = "日文"
                 MenuItem62.Text = "繁体中文"
                 MenuItem63.Text = "简体中文"
@@ -155,7 +155,7 @@ Partial Public Class DalderixClient
     ''' Opens the file picked in the file list. Image files go to PictureBox4, text files go to
     ''' TextBox6, and any other file is passed to the shell. The preview then opens on Panel5.
     ''' </summary>
-    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
         ShowWaitCursor()
         Try
             ' The selected entry is a ^-separated record. Only an entry starting with "a" supplies
@@ -381,7 +381,7 @@ Partial Public Class DalderixClient
         TextBox15.Focus()
     End Sub
 
-    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         PanelP1.Visible = False
         Panel1.Visible = True
         Menu = MainMenu1
@@ -393,7 +393,7 @@ Partial Public Class DalderixClient
     ''' characters of TextBox5. On a match it stores the key and the date in the registry and exits
     ''' the application.
     ''' </summary>
-    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
         Dim ilPC(20) As Integer
         Dim FillerRC As Long
         ' Line breaks are removed first, so a pasted key that ends in a newline still passes the

@@ -475,7 +475,7 @@ Partial Public Class DalderixClient
             End If
         End If
     End Function
-    Private Sub MenuItem11_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem11_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
         If NoReg = 2 Then
             Filler = FillerSeqNoAdd("The program is expired", ThisYear)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
@@ -657,7 +657,7 @@ Partial Public Class DalderixClient
             Me.Text = Filler6
         End Try
     End Sub
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         ' Marks every entry. Folders are included, but only files are acted on by the upload.
         ReDim FillerSortby(0 To AryFile.Count - 1)
@@ -669,7 +669,7 @@ Partial Public Class DalderixClient
         InitDraw3()
         System.Windows.Forms.Cursor.Current = Cursors.Default
     End Sub
-    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         ' A new array starts all zero, which clears every mark.
         ReDim FillerSortby(0 To AryFile.Count - 1)
         LineNOa1 = 1

@@ -373,6 +373,7 @@ Partial Public Class DalderixClient
             MenuItem5.Text = FillerSeqNoAdd("All Unselected", ThisYear) + "(" + FillerS4 + ")"
             MenuItem8.Text = FillerSeqNoAdd("View", ThisYear) + "(" + FillerS4 + "-" + FillerSeqNoAdd("Cursor", ThisYear) + ")"
             MenuItem12.Text = FillerSeqNoAdd("File", ThisYear)
+            MenuItem113.Text = FillerSeqNoAdd("Record", ThisYear) + "(" + FillerS3 + ")"
 
             Panel2.Location = D1
             Panel2.Visible = True

@@ -5,7 +5,7 @@ Imports System.Net.Sockets
 Partial Public Class DalderixClient
     Inherits System.Windows.Forms.Form
 
-    Private Sub MenuItem113_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem113_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem113.Click
         If NoReg = 2 Then
             Filler = FillerSeqNoAdd("The program is expired", ThisYear)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
@@ -208,6 +208,211 @@ Partial Public Class DalderixClient
         Return lSize
     End Function
 
+    ''' <summary>
+    ''' Connects the control socket, logs in with the user and password, and sets Run3 = 1 when the
+    ''' server names a UNIX system, so that paths go out with "/". A refused login or no server
+    ''' ends in an exception.
+    ''' </summary>
+    Public Function Login() As Boolean
+        Dim ipHost As IPHostEntry = Dns.Resolve(m_sRemoteHost)
+        m_objClientSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+        m_objClientSocket.Connect(New IPEndPoint(ipHost.AddressList(0), m_iRemotePort))
+        ReadReply()
+        If m_iRetValue <> 220 Then
+            CloseConnection()
+            Throw New IO.IOException(m_sReply)
+        End If
+        SendCommand("USER " & m_sRemoteUser)
+        If m_iRetValue = 331 Then
+            SendCommand("PASS " & m_sRemotePassword)
+        End If
+        If Not (m_iRetValue = 230 Or m_iRetValue = 202) Then
+            CloseConnection()
+            Throw New IO.IOException(m_sReply)
+        End If
+        m_bLoggedIn = True
+        SendCommand("SYST")
+        If m_sReply.ToUpper.IndexOf("UNIX") >= 0 Then
+            Run3 = 1
+        End If
+        SendCommand("TYPE I")
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Sends one command line and reads its reply.
+    ''' </summary>
+    Private Sub SendCommand(ByVal sCommand As String)
+        Dim cmdBytes() As Byte = ASCII.GetBytes(sCommand & vbCrLf)
+        m_objClientSocket.Send(cmdBytes, cmdBytes.Length, 0)
+        ReadReply()
+    End Sub
+
+    ''' <summary>
+    ''' Reads a whole reply, a multi-line one up to its last line "nnn text", into m_sReply and its
+    ''' code into m_iRetValue. It reads a byte at a time, so it never takes the next reply's bytes.
+    ''' </summary>
+    Private Sub ReadReply()
+        Dim sLine As String
+        Do
+            sLine = ""
+            Do
+                If m_objClientSocket.Receive(m_aBuffer, 1, 0) = 0 Then
+                    Throw New IO.IOException("Connection closed")
+                End If
+                sLine = sLine & ChrW(m_aBuffer(0))
+            Loop Until sLine.EndsWith(vbLf)
+        Loop Until sLine.Length > 3 AndAlso IsNumeric(sLine.Substring(0, 3)) AndAlso sLine.Substring(3, 1) = " "
+        m_sReply = sLine.Replace(vbCr, "").Replace(vbLf, "")
+        m_iRetValue = CInt(m_sReply.Substring(0, 3))
+    End Sub
+
+    ''' <summary>
+    ''' Asks for passive mode and connects a socket to the address and port of the 227 reply,
+    ''' "227 Entering Passive Mode (h1,h2,h3,h4,p1,p2)".
+    ''' </summary>
+    Private Function CreateDataSocket() As Socket
+        SendCommand("PASV")
+        If m_iRetValue <> 227 Then
+            Throw New IO.IOException(m_sReply)
+        End If
+        Dim sParts() As String = m_sReply.Substring(m_sReply.IndexOf("(") + 1).Split(")"c)(0).Split(","c)
+        Dim ipEndPoint As New IPEndPoint(IPAddress.Parse(sParts(0) & "." & sParts(1) & "." & sParts(2) & "." & sParts(3)), CInt(sParts(4)) * 256 + CInt(sParts(5)))
+        Dim clientSocket As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+        clientSocket.Connect(ipEndPoint)
+        Return clientSocket
+    End Function
+
+    ''' <summary>
+    ''' Sends a command that changes the server's folders or files; a reply other than sOkCode
+    ''' sets RunEr = 1 and leaves the connection as it is.
+    ''' </summary>
+    Private Sub SendFileCommand(ByVal sCommand As String, ByVal iOkCode As Integer)
+        If Not m_bLoggedIn Then
+            Login()
+        End If
+        SendCommand(sCommand)
+        If m_iRetValue <> iOkCode Then
+            RunEr = 1
+            MessageString = m_sReply
+        End If
+    End Sub
+
+    Public Sub ChangeDirectory(ByVal sDirName As String)
+        SendFileCommand("CWD " & sDirName, 250)
+    End Sub
+
+    Public Sub DeleteFile(ByVal sFileName As String)
+        SendFileCommand("DELE " & sFileName, 250)
+    End Sub
+
+    Public Sub RenameFile(ByVal sOldFileName As String, ByVal sNewFileName As String)
+        SendFileCommand("RNFR " & sOldFileName, 350)
+        If RunEr = 0 Then
+            SendFileCommand("RNTO " & sNewFileName, 250)
+        End If
+    End Sub
+
+    Public Sub CreateDirectory(ByVal sDirName As String)
+        SendFileCommand("MKD " & sDirName, 257)
+    End Sub
+
+    Public Sub RemoveDirectory(ByVal sDirName As String)
+        SendFileCommand("RMD " & sDirName, 250)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the data connection and sends sCommand for a transfer; a refusal sets RunEr = 1 and
+    ''' gives Nothing.
+    ''' </summary>
+    Private Function OpenTransfer(ByVal sCommand As String) As Socket
+        If Not m_bLoggedIn Then
+            Login()
+        End If
+        Dim clientSocket As Socket = CreateDataSocket()
+        SendCommand(sCommand)
+        If Not (m_iRetValue = 150 Or m_iRetValue = 125) Then
+            RunEr = 1
+            MessageString = m_sReply
+            clientSocket.Close()
+            Return Nothing
+        End If
+        Return clientSocket
+    End Function
+
+    ''' <summary>
+    ''' Closes the data connection and reads the transfer's closing reply.
+    ''' </summary>
+    Private Sub CloseTransfer(ByVal clientSocket As Socket)
+        clientSocket.Close()
+        ReadReply()
+        If Not (m_iRetValue = 226 Or m_iRetValue = 250) Then
+            RunEr = 1
+            MessageString = m_sReply
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Downloads sFileName into sLocalFileName; with bResume it goes on from the local file's end.
+    ''' </summary>
+    Public Sub DownloadFile(ByVal sFileName As String, ByVal sLocalFileName As String, ByVal bResume As Boolean)
+        Dim lOffset As Long = 0
+        If bResume AndAlso IO.File.Exists(sLocalFileName) Then
+            lOffset = New IO.FileInfo(sLocalFileName).Length
+            SendFileCommand("REST " & lOffset, 350)
+        End If
+        Dim clientSocket As Socket = OpenTransfer("RETR " & sFileName)
+        If clientSocket Is Nothing Then
+            Exit Sub
+        End If
+        Dim output As New IO.FileStream(sLocalFileName, If(lOffset > 0, IO.FileMode.Append, IO.FileMode.Create))
+        Do
+            m_iBytes = clientSocket.Receive(m_aBuffer, m_aBuffer.Length, 0)
+            output.Write(m_aBuffer, 0, m_iBytes)
+        Loop While m_iBytes > 0
+        output.Close()
+        CloseTransfer(clientSocket)
+    End Sub
+
+    ''' <summary>
+    ''' Uploads the local file into the current remote folder under its name, the part after the
+    ''' last "\" of the device path; with bResume it goes on from the remote file's size.
+    ''' </summary>
+    Public Sub UploadFile(ByVal sFileName As String, ByVal bResume As Boolean)
+        Dim input As New IO.FileStream(sFileName, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim sRemoteName As String = sFileName.Substring(sFileName.LastIndexOf("\") + 1)
+        If bResume Then
+            input.Seek(GetFileSize(sRemoteName), IO.SeekOrigin.Begin)
+            SendFileCommand("REST " & input.Position, 350)
+        End If
+        Dim clientSocket As Socket = OpenTransfer("STOR " & sRemoteName)
+        If clientSocket Is Nothing Then
+            input.Close()
+            Exit Sub
+        End If
+        Do
+            m_iBytes = input.Read(m_aBuffer, 0, m_aBuffer.Length)
+            clientSocket.Send(m_aBuffer, m_iBytes, 0)
+        Loop While m_iBytes > 0
+        input.Close()
+        CloseTransfer(clientSocket)
+    End Sub
+
+    ''' <summary>
+    ''' Says QUIT and closes the control connection.
+    ''' </summary>
+    Public Sub CloseConnection()
+        If Not m_objClientSocket Is Nothing Then
+            Try
+                SendCommand("QUIT")
+            Finally
+                m_objClientSocket.Close()
+                m_objClientSocket = Nothing
+                m_bLoggedIn = False
+            End Try
+        End If
+    End Sub
+
     Public Sub ListenClose()
         If Not m_objClientSocket Is Nothing Then
             m_objClientSocket.Close()
@@ -362,5 +567,174 @@ Partial Public Class DalderixClient
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Sends one reply line to the client.
+    ''' </summary>
+    Public Sub SendCommand1(ByVal sText As String, ByVal objSocket As Socket)
+        Dim data1() As Byte = ASCII.GetBytes(sText & vbCrLf)
+        objSocket.Send(data1, data1.Length, 0)
+    End Sub
+
+    ''' <summary>
+    ''' The folder or file sPath names, from the home folder, in "/" form: absolute when it starts
+    ''' with "/" or "\", else relative to DirString; ".." never leaves the home folder.
+    ''' </summary>
+    Private Function ServerPath(ByVal sPath As String) As String
+        Dim aryParts As New ArrayList
+        sPath = sPath.Replace("\", "/")
+        If Not sPath.StartsWith("/") Then
+            sPath = DirString & "/" & sPath
+        End If
+        For Each sPart As String In sPath.Split("/"c)
+            If sPart = ".." Then
+                If aryParts.Count > 0 Then aryParts.RemoveAt(aryParts.Count - 1)
+            ElseIf sPart <> "" And sPart <> "." Then
+                aryParts.Add(sPart)
+            End If
+        Next
+        Return "/" & String.Join("/", CType(aryParts.ToArray(GetType(String)), String()))
+    End Function
+
+    ''' <summary>
+    ''' Accepts the client's data connection on the passive socket, after the 150 reply.
+    ''' </summary>
+    Private Sub ServerOpenData(ByVal objSocket As Socket)
+        SendCommand1("150 Opening data connection.", objSocket)
+        ServerSocket1 = ServerSocket.Accept()
+        ServerSocket.Close()
+    End Sub
+
+    Private Sub ServerCloseData(ByVal objSocket As Socket)
+        ServerSocket1.Close()
+        SendCommand1("226 Transfer complete.", objSocket)
+    End Sub
+
+    ''' <summary>
+    ''' Answers one command line from the client as an FTP server does, within the home folder
+    ''' HostDir; DirString is the current folder. An empty line means the client has gone.
+    ''' </summary>
+    Public Sub ComeCommand(ByVal sText As String, ByVal objSocket As Socket)
+        If sText = "" Then
+            Throw New IO.IOException("Connection closed")
+        End If
+        sText = sText.Replace(vbCr, "").Replace(vbLf, "")
+        Dim sArg As String = ""
+        If sText.IndexOf(" ") > 0 Then
+            sArg = sText.Substring(sText.IndexOf(" ") + 1)
+            sText = sText.Substring(0, sText.IndexOf(" "))
+        End If
+        Dim sFile As String = HostDir & ServerPath(sArg)
+        Select Case sText.ToUpper
+            Case "USER"
+                DirString = "/"
+                SendCommand1("331 User name okay, need password.", objSocket)
+            Case "PASS"
+                SendCommand1("230 User logged in.", objSocket)
+            Case "SYST"
+                SendCommand1("215 Windows_CE", objSocket)
+            Case "PWD"
+                SendCommand1("257 """ & DirString & """", objSocket)
+            Case "CWD", "CDUP"
+                If sText.ToUpper = "CDUP" Then sArg = ".."
+                If IO.Directory.Exists(HostDir & ServerPath(sArg)) Then
+                    DirString = ServerPath(sArg)
+                    SendCommand1("250 Directory changed.", objSocket)
+                Else
+                    SendCommand1("550 Directory not found.", objSocket)
+                End If
+            Case "TYPE", "NOOP"
+                SendCommand1("200 OK.", objSocket)
+            Case "PASV"
+                ServerPortUse = If(ServerPortUse < ServerPortEnd, ServerPortUse + 1, ServerPortstart)
+                Dim ipAddr As IPAddress = CType(objSocket.LocalEndPoint, IPEndPoint).Address
+                ServerSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+                ServerSocket.Bind(New IPEndPoint(ipAddr, ServerPortUse))
+                ServerSocket.Listen(1)
+                SendCommand1("227 Entering Passive Mode (" & ipAddr.ToString.Replace(".", ",") & "," & (ServerPortUse \ 256) & "," & (ServerPortUse Mod 256) & ").", objSocket)
+            Case "LIST", "NLST"
+                ' LIST lines take the Unix "ls -l" form that ReadHost and ChangDir parse.
+                Dim sList As New StringBuilder
+                For Each Info As IO.FileSystemInfo In New IO.DirectoryInfo(HostDir & DirString).GetFileSystemInfos()
+                    Dim sDate As String = Info.LastWriteTime.ToString(If(Info.LastWriteTime > Now.AddMonths(-6), "MMM dd HH:mm", "MMM dd yyyy"), Globalization.CultureInfo.InvariantCulture)
+                    If sText.ToUpper = "NLST" Then
+                        sList.Append(Info.Name & vbCrLf)
+                    ElseIf TypeOf Info Is IO.DirectoryInfo Then
+                        sList.Append("drwxr-xr-x 1 owner group 0 " & sDate & " " & Info.Name & vbCrLf)
+                    Else
+                        sList.Append("-rw-r--r-- 1 owner group " & CType(Info, IO.FileInfo).Length & " " & sDate & " " & Info.Name & vbCrLf)
+                    End If
+                Next
+                ServerOpenData(objSocket)
+                ServerSocket1.Send(Encoding.Default.GetBytes(sList.ToString))
+                ServerCloseData(objSocket)
+            Case "RETR"
+                If IO.File.Exists(sFile) Then
+                    ServerOpenData(objSocket)
+                    ServerSocket1.Send(IO.File.ReadAllBytes(sFile))
+                    ServerCloseData(objSocket)
+                Else
+                    SendCommand1("550 File not found.", objSocket)
+                End If
+            Case "STOR"
+                ServerOpenData(objSocket)
+                Dim output As New IO.FileStream(sFile, IO.FileMode.Create)
+                Dim aData(BLOCK_SIZE) As Byte
+                Dim iBytes As Integer
+                Do
+                    iBytes = ServerSocket1.Receive(aData)
+                    output.Write(aData, 0, iBytes)
+                Loop While iBytes > 0
+                output.Close()
+                ServerCloseData(objSocket)
+            Case "SIZE"
+                If IO.File.Exists(sFile) Then
+                    SendCommand1("213 " & New IO.FileInfo(sFile).Length, objSocket)
+                Else
+                    SendCommand1("550 File not found.", objSocket)
+                End If
+            Case "QUIT"
+                SendCommand1("221 Goodbye.", objSocket)
+            Case "TREC"
+                SendCommand1("200 Recording " & sArg & " seconds.", objSocket)
+            Case Else
+                ' The server offers download, upload and change of folder only: DELE, RNFR, RNTO,
+                ' MKD, RMD and the rest are refused.
+                SendCommand1("502 Command not implemented.", objSocket)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' The seconds that a remote recording lasts, kept in Temp\DalderixFTPRemoteSet.txt, which is
+    ''' written with 10 on first use. SetNo is the setting the caller asks for; the file keeps only
+    ''' this one.
+    ''' </summary>
+    Public Function ReadRomoteSet(ByVal SetNo As Int16) As Int16
+        If Not IO.File.Exists(OpenDataDirTemp & "\DalderixFTPRemoteSet.txt") Then
+            Dim Writer As New IO.StreamWriter(OpenDataDirTemp & "\DalderixFTPRemoteSet.txt", False, System.Text.Encoding.UTF8)
+            Writer.WriteLine("10")
+            Writer.Close()
+        End If
+        Dim Reader As New IO.StreamReader(OpenDataDirTemp & "\DalderixFTPRemoteSet.txt", System.Text.Encoding.UTF8)
+        ReadRomoteSet = CShort(Reader.ReadLine())
+        Reader.Close()
+    End Function
+
+    ''' <summary>
+    ''' Asks the server to record for iSeconds; a refusal sets RunEr = 1.
+    ''' </summary>
+    Public Function ReTakeRecord(ByVal iSeconds As Int16) As Boolean
+        SendFileCommand("TREC " & iSeconds, 200)
+        Return RunEr = 0
+    End Function
+
+    ''' <summary>
+    ''' Records iSeconds through the camera into the home folder, as a new file named by date and
+    ''' time, and returns when the recording is done.
+    ''' </summary>
+    Public Function TakeRecord(ByVal iSeconds As Integer) As Integer
+        camera = New HtcCamera()
+        camera.Record(IO.Path.Combine(HostDir, Format(Now, "yyyyMMdd_HHmmss") & ".wav"), iSeconds)
+        Return iSeconds
+    End Function
 
 End Class

@@ -67,6 +67,7 @@ Partial Class DalderixClient
         Me.MenuItem3 = New System.Windows.Forms.MenuItem
         Me.MenuItem5 = New System.Windows.Forms.MenuItem
         Me.MenuItem8 = New System.Windows.Forms.MenuItem
+        Me.MenuItem113 = New System.Windows.Forms.MenuItem
         Me.Panel4 = New System.Windows.Forms.Panel
         Me.Label10 = New System.Windows.Forms.Label
         Me.Label9 = New System.Windows.Forms.Label
@@ -446,6 +447,7 @@ Partial Class DalderixClient
         Me.MenuItem23.MenuItems.Add(Me.MenuItem3)
         Me.MenuItem23.MenuItems.Add(Me.MenuItem5)
         Me.MenuItem23.MenuItems.Add(Me.MenuItem8)
+        Me.MenuItem23.MenuItems.Add(Me.MenuItem113)
         Me.MenuItem23.Text = "Menu"
         '
         'MenuItem24

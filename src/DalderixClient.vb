@@ -131,6 +131,7 @@ Partial Public Class DalderixClient
     Friend WithEvents Button4 As System.Windows.Forms.Button
     Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem113 As System.Windows.Forms.MenuItem
 
     ''' <summary>
     ''' InitializeComponent creates the controls, so no code may touch them before this call.

@@ -236,7 +236,9 @@ Public Class DataDraw1
                                     Dim rect_orig As New Rectangle(0, 0, img.Width, img.Height)
                                     g.DrawImage(img, rect1, rect_orig, GraphicsUnit.Pixel)
                                 Else
-                                    b = New Bitmap(OpenDataDirData & "\morethan10016.jpg")
+                                    Dim fs As New FileStream(OpenDataDirData & "\morethan10016.jpg", FileMode.Open, FileAccess.Read)
+                                    b = New Bitmap(fs)
+                                    fs.Close()
                                     g.DrawImage(b, 208, CShort(WideCount * j) + 21)
                                 End If
 
@@ -295,6 +297,9 @@ Public Class DataDraw1
 
 
     Dim chords As New Point()
+    Public Sub setLocation(ByVal thisPosition As Integer)
+        Position = thisPosition
+    End Sub
     ''' <summary>
     ''' Copies the shared Bmp1 onto g at chords, which stays at (0, 0).
     ''' </summary>

@@ -16,6 +16,9 @@ Public Class DataDraw2
     Public number As Integer
     Dim f As New Font("Impact", 14, FontStyle.Regular)
     Dim chords As New Point
+    Public Sub setLocation(ByVal thisPosition As Integer)
+        Position = thisPosition
+    End Sub
 
     <Runtime.InteropServices.StructLayoutAttribute(System.Runtime.InteropServices.LayoutKind.Sequential, CharSet:=System.Runtime.InteropServices.CharSet.Ansi)> _
 Public Structure SHFILEINFO
@@ -200,7 +203,9 @@ ByVal uFlags As Integer) As IntPtr
 
                         ' The icon is loaded from the Data folder every time a row is drawn, so a
                         ' missing icon file throws here.
-                        imgfile = New System.Drawing.Bitmap(img2)
+                        Dim fs As New System.IO.FileStream(img2, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                        imgfile = New System.Drawing.Bitmap(fs)
+                        fs.Close()
                         Smgr.DrawImage(imgfile, 1, LineSep * s2 + 21)
 
                     Else
@@ -229,7 +234,9 @@ ByVal uFlags As Integer) As IntPtr
                         End If
                         img8 = OpenDataDirData & "\directorybmp.jpg"
 
-                        imgfile = New System.Drawing.Bitmap(img8)
+                        Dim fs As New System.IO.FileStream(img8, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                        imgfile = New System.Drawing.Bitmap(fs)
+                        fs.Close()
                         Smgr.DrawImage(imgfile, 1, LineSep * s2 + 21)
 
                         Try

@@ -18,9 +18,9 @@ Public Class Memory
     Public Shared Function LocalReAlloc(ByVal hMem As IntPtr, ByVal uBytes As Integer, ByVal fuFlags As Integer) As IntPtr
     End Function
     ''' <summary>
-    ''' showLine is ByVal, so the status text set here never reaches the caller.
+    ''' showLine is ByRef, so the caller reads the last status text set here.
     ''' </summary>
-    Public Shared Sub TestProc(ByVal showLine As String)
+    Public Shared Sub TestProc(ByRef showLine As String)
         Dim ptrLocal As IntPtr = IntPtr.Zero
         Dim index As Integer
 

@@ -476,13 +476,13 @@ Serror:
         TextBox9.Focus()
     End Sub
 
-    Private Sub MenuItem27_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem27_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem27.Click
         Panel4.Visible = False
         Panel2.Visible = True
         Menu = MainMenu4
     End Sub
 
-    Private Sub MenuItem36_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem36_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem36.Click
 
         Dim DirName, DirName2, Path, FillerAAa As String
         Dim DriveX As String
@@ -637,10 +637,10 @@ Serror:
         Dim FolderLenght As Int32
 
 
-        ' Parent of DriveX: "\a\b" gives "\a". For "\a" the index is 0 and DirName2 stays "\a".
+        ' Parent of DriveX: "\a\b" gives "\a". For "\a" the index is 0 and the parent is the root.
         FolderLenght = DriveX.LastIndexOf("\")
         If FolderLenght = 0 Then
-            DirName2 = DriveX
+            DirName2 = "\"
         Else
             DirName2 = DriveX.Substring(0, FolderLenght)
         End If
@@ -710,7 +710,7 @@ Serror:
         Exit Sub
     End Sub
 
-    Private Sub HScrollBar1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HScrollBar1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles HScrollBar1.ValueChanged
         Dim PhotoPoint As Point
 
         ' Two positions only: 0 shows the left half, any other value shifts by -224, half of the
@@ -790,6 +790,8 @@ Serror:
         End If
 
     End Sub
+    Delegate Sub UpdateProgressDelegate(ByVal Message As String)
+
     Sub UpdateProgress(ByVal Message As String)
         ' DoWork runs on a background thread, so the call is sent to the form's thread before
         ' touching ListView101.
@@ -808,7 +810,7 @@ Serror:
 
         End If
     End Sub
-    Private Sub MenuItem103_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem103_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem103.Click
 
         If Not IO.Directory.Exists(TextBox102.Text) Then
             Filler = FillerSeqNoAdd("Directory not found", ThisYear)
@@ -901,6 +903,104 @@ Serror:
             StartListen(TextBox101.Text)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Opens the server screen with this machine's address, port 21, the user name and the Server
+    ''' folder as the home folder.
+    ''' </summary>
+    Private Sub MenuItem4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+        Dim PhotoLocation As Point
+        Panel1.Visible = False
+        Panel101.Location = PhotoLocation
+        Panel101.Visible = True
+        ListView101.Visible = False
+        Label101.Text = IpListen()
+        TextBox101.Text = "21"
+        TextBox103.Text = TextBox3.Text
+        TextBox102.Text = OpenDataDirServer
+        MenuItem101.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem102.Text = FillerSeqNoAdd("Menu", ThisYear)
+        MenuItem103.Text = FillerSeqNoAdd("Run Server", ThisYear)
+        MenuItem104.Text = FillerSeqNoAdd("Stop Server", ThisYear)
+        MenuItem105.Text = FillerSeqNoAdd("Home Directory", ThisYear)
+        MenuItem106.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem107.Text = FillerSeqNoAdd("Accept", ThisYear)
+        Label102.Text = FillerSeqNoAdd("Port", ThisYear)
+        Label106.Text = FillerSeqNoAdd("User Name", ThisYear)
+        Label103.Text = FillerSeqNoAdd("Home Directory", ThisYear)
+        Label104.Text = FillerSeqNoAdd("Allow one connection only", ThisYear)
+        Label105.Text = FillerSeqNoAdd("Function: download Upload ChangeDirectory", ThisYear)
+        CheckBox101.Text = FillerSeqNoAdd("anonymous", ThisYear)
+        MenuItem104.Enabled = False
+        Me.Menu = MainMenu101
+    End Sub
+
+    ''' <summary>
+    ''' Ends the log loop, closes the listening and session sockets, and puts the screen back as it
+    ''' was before Run Server.
+    ''' </summary>
+    Private Sub MenuItem104_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem104.Click
+        QuantityNO = 1
+        ListenClose()
+        MenuItem104.Enabled = False
+        MenuItem101.Enabled = True
+        MenuItem103.Enabled = True
+        MenuItem105.Enabled = True
+        TextBox101.Visible = True
+        TextBox102.Visible = True
+        TextBox103.Visible = True
+        ListView101.Visible = False
+        Label106.Visible = True
+        CheckBox101.Visible = True
+        Label102.Visible = True
+        Label103.Visible = True
+        Label104.Visible = True
+        Label105.Visible = True
+    End Sub
+
+    ''' <summary>
+    ''' Lists the parent of the home folder and the folders in it, to pick a new home folder.
+    ''' </summary>
+    Private Sub MenuItem105_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem105.Click, Button4.Click
+        If Not IO.Directory.Exists(TextBox102.Text) Then
+            Filler = FillerSeqNoAdd("Directory not found", ThisYear)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            Exit Sub
+        End If
+        Dim HomeDirectory As New IO.DirectoryInfo(TextBox102.Text)
+        ListView101.Columns.Clear()
+        ListView101.Columns.Add(New ColHeader(FillerSeqNoAdd("Home Directory", ThisYear), 238, HorizontalAlignment.Left, True))
+        ListView101.Items.Clear()
+        If Not HomeDirectory.Parent Is Nothing Then
+            ListView101.Items.Add(HomeDirectory.Parent.FullName)
+        End If
+        For Each Folder As IO.DirectoryInfo In HomeDirectory.GetDirectories()
+            ListView101.Items.Add(Folder.FullName)
+        Next
+        ListView101.Location = New Point(0, 0)
+        ListView101.Size = Panel101.Size
+        ListView101.Visible = True
+        ListView101.BringToFront()
+        Me.Menu = MainMenu102
+    End Sub
+
+    Private Sub MenuItem106_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem106.Click
+        ListView101.Visible = False
+        Me.Menu = MainMenu101
+    End Sub
+
+    Private Sub MenuItem107_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem107.Click
+        If ListView101.SelectedItems.Count > 0 Then
+            TextBox102.Text = ListView101.SelectedItems(0).Text
+        End If
+        MenuItem106_Click(sender, e)
+    End Sub
+
+    Private Sub MenuItem101_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem101.Click
+        Panel101.Visible = False
+        Panel1.Visible = True
+        Me.Menu = MainMenu1
     End Sub
 
 End Class
