@@ -69,6 +69,9 @@ Partial Public Class DalderixClient
         ' gives its folder, so the working folders sit beside the program.
         Dim TA As String = System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase
         OpenDataDir = TA.Substring(0, TA.LastIndexOf("\") + 1)
+        ' A CodeBase with no backslash (a file:/// address) leaves the current folder, named ".\" so
+        ' that File.Exists takes the paths built on it.
+        If OpenDataDir = "" Then OpenDataDir = ".\"
 
         OpenDataDirTemp = OpenDataDir & "Temp"
         If Not Directory.Exists(OpenDataDirTemp) Then

@@ -104,6 +104,7 @@ Module Module1
             Ss1 = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase
             ' Keeps the trailing backslash, so folder names are appended without a separator.
             OpenDataDir = Ss1.Substring(0, Ss1.LastIndexOf("\") + 1)
+            If OpenDataDir = "" Then OpenDataDir = ".\"
 
             OpenDataDirTemp = OpenDataDir & "Temp"
             If Not System.IO.Directory.Exists(OpenDataDirTemp) Then
