@@ -441,8 +441,8 @@ Partial Public Class DalderixClient
 
 
     Public Sub Restart()
-        ' After Stop Server (QuantityNO = 1) a session that ends does not listen again.
-        If QuantityNO = 1 Then Exit Sub
+        ' After Stop Server, which disables itself, a session that ends does not listen again.
+        If Not MenuItem104.Enabled Then Exit Sub
         ListenClose()
         StartListen(m_iRemotePort)
     End Sub
