@@ -284,7 +284,7 @@ Partial Public Class DalderixClient
     End Function
 
     ''' <summary>
-    ''' Sends a command that changes the server's folders or files; a reply other than sOkCode
+    ''' Sends a command that changes the server's folders or files; a reply other than iOkCode
     ''' sets RunEr = 1 and leaves the connection as it is.
     ''' </summary>
     Private Sub SendFileCommand(ByVal sCommand As String, ByVal iOkCode As Integer)

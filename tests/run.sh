@@ -8,8 +8,7 @@ dotnet build tests/ValvoDex.Tests.vbproj
 RUNNER=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 cd tests/bin/Debug/net48
 export HOME="$(mktemp -d)" MONO_IOMAP=all http_proxy=http://127.0.0.1:3128
-STATUS=0
-unshare -n -p -f --mount-proc sh -c "ip link set lo up; mono Stubs.exe 3128 & PROXY=\$!; xvfb-run -a mono --debug $RUNNER ValvoDex.Tests.dll -noshadow -parallel none $*; STATUS=\$?; kill \$PROXY; exit \$STATUS" 2>&1 | tee "$HOME/tests.log" || STATUS=$?
+unshare -n -p -f --mount-proc sh -c "ip link set lo up; mono Stubs.exe 3128 & PROXY=\$!; xvfb-run -a mono --debug $RUNNER ValvoDex.Tests.dll -noshadow -parallel none $*; STATUS=\$?; kill \$PROXY; exit \$STATUS" 2>&1 | tee "$HOME/tests.log"
 STATUS=${PIPESTATUS[0]}
 awk -F'[:,] *' '/Total: /{print $2 - $6 - $8 " passed, " $6 " failed, " $8 " skipped"}' "$HOME/tests.log"
 exit $STATUS
