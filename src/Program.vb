@@ -969,6 +969,10 @@ Serror:
             Exit Sub
         End If
         Dim HomeDirectory As New IO.DirectoryInfo(TextBox102.Text)
+        ListView101.Location = New Point(0, 0)
+        ListView101.Size = Panel101.Size
+        ListView101.Visible = True
+        ListView101.BringToFront()
         ListView101.Columns.Clear()
         ListView101.Columns.Add(New ColHeader(FillerSeqNoAdd("Home Directory", ThisYear), 238, HorizontalAlignment.Left, True))
         ListView101.Items.Clear()
@@ -978,10 +982,6 @@ Serror:
         For Each Folder As IO.DirectoryInfo In HomeDirectory.GetDirectories()
             ListView101.Items.Add(Folder.FullName)
         Next
-        ListView101.Location = New Point(0, 0)
-        ListView101.Size = Panel101.Size
-        ListView101.Visible = True
-        ListView101.BringToFront()
         Me.Menu = MainMenu102
     End Sub
 
