@@ -79,7 +79,7 @@ Public Class StartTests
         F.MenuItem21.PerformClick()
         Assert.True(F.PanelP1.Visible)
         Assert.Equal(8, F.TextBox5.Text.Length)
-        For Each Entry As String() In {({"12a4567890", "Only numeric characters"}), ({"123", "Only 10 digits"}), ({"1234567890", "Registration key incorrect"})}
+        For Each Entry As String() In {({"12a4567890", "Only numeric character"}), ({"123", "Only 10 digits"}), ({"1234567890", "Registration key incorrect"})}
             F.TextBox15.Text = Entry(0)
             Click(F.MenuItem9)
             Assert.Equal({Entry(1)}, Messages)
