@@ -621,12 +621,16 @@ Partial Public Class DalderixClient
         End If
         sText = sText.Replace(vbCr, "").Replace(vbLf, "")
         Dim sArg As String = ""
-        If sText.IndexOf(" ") > 0 Then
-            sArg = sText.Substring(sText.IndexOf(" ") + 1)
-            sText = sText.Substring(0, sText.IndexOf(" "))
+        Dim iSpace As Integer = sText.IndexOf(" ")
+        If iSpace > 0 Then
+            sArg = sText.Substring(iSpace + 1)
+            sText = sText.Substring(0, iSpace)
         End If
-        Dim sFile As String = HostDir & ServerPath(sArg)
-        Select Case sText.ToUpper
+        sText = sText.ToUpper
+        If sText = "CDUP" Then sArg = ".."
+        Dim sPath As String = ServerPath(sArg)
+        Dim sFile As String = HostDir & sPath
+        Select Case sText
             Case "USER"
                 DirString = "/"
                 SendCommand1("331 User name okay, need password.", objSocket)
@@ -637,9 +641,8 @@ Partial Public Class DalderixClient
             Case "PWD"
                 SendCommand1("257 """ & DirString & """", objSocket)
             Case "CWD", "CDUP"
-                If sText.ToUpper = "CDUP" Then sArg = ".."
-                If IO.Directory.Exists(HostDir & ServerPath(sArg)) Then
-                    DirString = ServerPath(sArg)
+                If IO.Directory.Exists(sFile) Then
+                    DirString = sPath
                     SendCommand1("250 Directory changed.", objSocket)
                 Else
                     SendCommand1("550 Directory not found.", objSocket)
@@ -658,7 +661,7 @@ Partial Public Class DalderixClient
                 Dim sList As New StringBuilder
                 For Each Info As IO.FileSystemInfo In New IO.DirectoryInfo(HostDir & DirString).GetFileSystemInfos()
                     Dim sDate As String = Info.LastWriteTime.ToString(If(Info.LastWriteTime > Now.AddMonths(-6), "MMM dd HH:mm", "MMM dd yyyy"), Globalization.CultureInfo.InvariantCulture)
-                    If sText.ToUpper = "NLST" Then
+                    If sText = "NLST" Then
                         sList.Append(Info.Name & vbCrLf)
                     ElseIf TypeOf Info Is IO.DirectoryInfo Then
                         sList.Append("drwxr-xr-x 1 owner group 0 " & sDate & " " & Info.Name & vbCrLf)
