@@ -23,9 +23,13 @@ Partial Public Class DalderixClient
                 File.Delete(Strt1)
             End If
         End If
-        Dim sr As StreamReader = New StreamReader(Strt1, System.Text.Encoding.UTF8)
-        Filler = sr.ReadLine.ToString
-        sr.Close()
+        ' A missing or just deleted file gives an empty list.
+        Filler = ","
+        If File.Exists(Strt1) = True Then
+            Dim sr As StreamReader = New StreamReader(Strt1, System.Text.Encoding.UTF8)
+            Filler = sr.ReadLine.ToString
+            sr.Close()
+        End If
         ' The stored line begins with a comma, which is dropped here. For example, ",abc,de,"
         ' becomes "abc,de,", which yields the items "abc" and "de".
         Filler = Filler.Substring(1)

@@ -4,6 +4,7 @@
 Public Class StartTests
     <Fact>
     Public Sub StartFillsTheBoxesFromTheSavedSettingsAndShowsTheTrialDays()
+        Directory.CreateDirectory("Temp")
         File.WriteAllText("Temp/DalderixFTPClentScreenset.txt", "127.0.0.1^2121^me^secret^" & vbCrLf)
         Dim F As DalderixClient = NewClient(3)
         Assert.Equal({"127.0.0.1", "2121", "me", "secret"}, {F.TextBox1.Text, F.TextBox2.Text, F.TextBox3.Text, F.TextBox4.Text})
@@ -43,6 +44,11 @@ Public Class StartTests
         F.MenuItem28.PerformClick()
         Assert.Equal("admin", F.TextBox3.Text)
         Assert.True(F.TextBox3.Visible)
+        File.WriteAllText("Temp/ClientPasswordData.txt", ",")
+        F.Button3.PerformClick()
+        Assert.False(File.Exists("Temp/ClientPasswordData.txt"))
+        Assert.Equal({"Password0", "0"}, {F.ListView1.Columns(0).Text, F.ListView1.Items.Count.ToString})
+        F.MenuItem10.PerformClick()
         F.Close()
     End Sub
 
