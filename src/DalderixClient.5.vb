@@ -48,7 +48,7 @@ Partial Public Class DalderixClient
                     Dim sin, sui, tot3, ix As Integer
                     sin = 0
                     tot3 = 1
-                    For ix = 0 To strFile.Length
+                    For ix = 0 To strFile.Length - 1
                         strupdat = strFile.Substring(ix, 1)
                         If strupdat = " " And tot3 = 1 Then
                             sin = sin + 1
@@ -62,6 +62,8 @@ Partial Public Class DalderixClient
                             Exit For
                         End If
                     Next
+                    ' A line with fewer than eight fields, such as the summary "total 12", is no entry.
+                    If sin < 8 Then Continue For
                     strupdat = Trim(strFile.Substring(ix + 1))
                     strFile = Trim(strFile.Substring(0, ix))
                     Do
@@ -174,7 +176,7 @@ Partial Public Class DalderixClient
                 Dim sin, sui, tot3, ix As Integer
                 sin = 0
                 tot3 = 1
-                For ix = 0 To strFile.Length
+                For ix = 0 To strFile.Length - 1
                     strupdat = strFile.Substring(ix, 1)
                     If strupdat = " " And tot3 = 1 Then
                         sin = sin + 1
@@ -188,12 +190,15 @@ Partial Public Class DalderixClient
                         Exit For
                     End If
                 Next
+                ' A line with fewer than eight fields, such as the summary "total 12", is no entry.
+                If sin < 8 Then Continue For
                 strupdat = Trim(strFile.Substring(ix + 1))
                 strFile = Trim(strFile.Substring(0, ix))
                 Do
                     strFile = strFile.Replace("  ", " ")
                     sui = strFile.IndexOf("  ")
                 Loop Until sui < 0
+                If strupdat.IndexOf("^") >= 0 Then Continue For
 
                 strFile = strFile.Replace(" ", "^")
                 strFile = strFile & "^" & strupdat

@@ -38,6 +38,7 @@ Partial Public Class DalderixClient
                 AryFile1 = New ArrayList
                 Dim File1 As Int32 = ReadHost(0)
                 If File1 = 1 Then
+                    Me.Text = Smes
                     Exit Sub
                 End If
                 AryFile1.Sort()
@@ -136,13 +137,15 @@ Partial Public Class DalderixClient
         SendCommand("NLST " & sMask)
         If Not (m_iRetValue = 150 Or m_iRetValue = 125) Then
             MessageString = m_sReply
+            clientSocket.Close()
+            Throw New IO.IOException(m_sReply)
         End If
         m_sMes = ""
         Do
             Array.Clear(m_aBuffer, 0, m_aBuffer.Length)
             bytesRead = clientSocket.Receive(m_aBuffer, m_aBuffer.Length, 0)
             m_sMes = m_sMes + ASCII.GetString(m_aBuffer, 0, bytesRead)
-        Loop While bytesRead >= m_aBuffer.Length
+        Loop While bytesRead > 0
         Dim str(0) As Char
         str(0) = Chr(10)
         Dim sSeparator As String() = m_sMes.Split(str)
@@ -165,6 +168,8 @@ Partial Public Class DalderixClient
         SendCommand("LIST")
         If Not (m_iRetValue = 150 Or m_iRetValue = 125) Then
             MessageString = m_sReply
+            clientSocket.Close()
+            Throw New IO.IOException(m_sReply)
         End If
         System.Threading.Thread.Sleep(700)
 
@@ -177,7 +182,7 @@ Partial Public Class DalderixClient
             Else
                 m_sMes = m_sMes + ASCII.GetString(m_aBuffer, 0, bytesRead)
             End If
-        Loop While bytesRead >= m_aBuffer.Length
+        Loop While bytesRead > 0
         Dim str(0) As Char
         str(0) = Chr(10)
         Dim sSeparator As String() = m_sMes.Split(str)
@@ -558,7 +563,7 @@ Partial Public Class DalderixClient
                     m_objClientSocket = Nothing
                 End If
 
-                rrtFlag = CInt(Trim(mess1.Substring(mess1.IndexOf(" "))))
+                rrtFlag = CInt(Val(mess1.Substring(4)))
                 rrtFlag = TakeRecord(rrtFlag)
             End If
 

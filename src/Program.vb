@@ -673,7 +673,7 @@ Serror:
                 CountdA1 = 0
                 DataSeqNo = 0
                 Bmp2 = Nothing
-                Bmp2 = New Bitmap(464, 128)
+                Bmp2 = New Bitmap(448, 128)
 
 
                 LineNOa1 = 1
@@ -774,7 +774,7 @@ ReadResetTimex:
             If RowS1 <> "" And RowS1 <> vbCrLf Then
 
                 ReadShowTimeString2 = Format(Now.Hour, "00") & ":" & Format(Now.Minute, "00") & ":" & Format(Now.Second, "00") & "  " & RowS1
-                UpdateProgress(String.Format(ReadShowTimeString2))
+                UpdateProgress(ReadShowTimeString2)
             End If
             ColS1 = RowS1
         End If

@@ -22,7 +22,7 @@ Public Class ClientTests
 
     <Fact>
     Public Sub ListLinesGiveTypeNameSizeFolderAndDate()
-        Using Server As New PyFtpd()
+        Using Server As New PyFtpd(True)
             Dim F As DalderixClient = Connect(Server.Port, "u", "p")
             Dim Old As String() = AryFile1.ToArray().Select(Function(Entry) CStr(Entry)).Single(Function(Entry) Entry.StartsWith("fold.txt^")).Split("^"c)
             Assert.Equal(New Date(2020, 1, 2), CDate(Old(1)))
@@ -32,6 +32,8 @@ Public Class ClientTests
             Assert.Equal("\sub", CStr(AryFile1(0)).Split("^"c)(3))
             Assert.Equal(Now.Year, CDate(CStr(AryFile1(1)).Split("^"c)(1)).Year)
             Assert.EndsWith("^5^\sub^", CStr(AryFile1(1)))
+            Directory.Delete(Path.Combine(Server.Root, "sub"), True)
+            Assert.Throws(Of IOException)(Sub() F.ChangDir("\sub", "sub"))
             F.Close()
         End Using
     End Sub

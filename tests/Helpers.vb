@@ -122,7 +122,8 @@ End Class
 
 ''' <summary>
 ''' Debian's pyftpdlib on 127.0.0.1, user "u", password "p", over a new folder holding a.txt,
-''' b.bin, old.txt (from 2020), sub\c.txt and the empty folder top.
+''' b.bin, old.txt (from 2020), sub\c.txt and the empty folder top. With Summary, each listing
+''' begins with the line "total 1", as many servers' listings do.
 ''' </summary>
 Public Class PyFtpd
     Implements IDisposable
@@ -130,7 +131,14 @@ Public Class PyFtpd
     Public ReadOnly Root As String = NewFolder()
     Private ReadOnly Server As Process
 
-    Public Sub New()
+    Public Sub New(Optional ByVal Summary As Boolean = False)
+        Dim Program As String = "-m pyftpdlib"
+        If Summary Then
+            Program = Path.Combine(NewFolder(), "summary.py")
+            File.WriteAllText(Program, "from pyftpdlib import filesystems" & vbLf & "from pyftpdlib.__main__ import main" & vbLf &
+                              "List = filesystems.AbstractedFS.format_list" & vbLf &
+                              "filesystems.AbstractedFS.format_list = lambda self, *args: iter([b'total 1\r\n'] + list(List(self, *args)))" & vbLf & "main()" & vbLf)
+        End If
         File.WriteAllText(Path.Combine(Root, "a.txt"), "hello")
         File.WriteAllBytes(Path.Combine(Root, "b.bin"), Enumerable.Range(0, 5000).Select(Function(i) CByte(i Mod 251)).ToArray())
         File.WriteAllText(Path.Combine(Root, "old.txt"), "old")
@@ -138,7 +146,7 @@ Public Class PyFtpd
         Directory.CreateDirectory(Path.Combine(Root, "sub"))
         File.WriteAllText(Path.Combine(Root, "sub", "c.txt"), "inner")
         Directory.CreateDirectory(Path.Combine(Root, "top"))
-        Server = Process.Start("/bin/sh", String.Format("-c ""exec /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p {0} -w -d {1} -u u -P p 2>/dev/null""", Port, Root))
+        Server = Process.Start("/bin/sh", String.Format("-c ""exec /usr/bin/python3 {2} -i 127.0.0.1 -p {0} -w -d {1} -u u -P p 2>/dev/null""", Port, Root, Program))
         WaitFor(Function() Listens(Port))
     End Sub
 
