@@ -206,6 +206,7 @@ Partial Public Class DalderixClient
             If st1.ToLower.IndexOf(".jpg") > 0 Or st1.ToLower.IndexOf(".bmp") > 0 Or st1.ToLower.IndexOf(".png") > 0 Or st1.ToLower.IndexOf(".2bp") > 0 Or st1.ToLower.IndexOf(".gif") > 0 Then
                 TextBox6.Visible = False
                 PictureBox4.Visible = True
+                If Not PictureBox4.Image Is Nothing Then PictureBox4.Image.Dispose()
                 PictureBox4.Image = CType(MakeBitmap2(PictureBox4.Width, PictureBox4.Height, stWhole), Bitmap)
             ElseIf st1.ToLower.IndexOf(".ini") > 0 Or st1.ToLower.IndexOf(".csv") > 0 Or st1.ToLower.IndexOf(".cfg") > 0 Or st1.ToLower.IndexOf(".log") > 0 Or st1.ToLower.IndexOf(".txt") > 0 Then
                 TextBox6.Visible = True
@@ -247,9 +248,10 @@ Partial Public Class DalderixClient
      As System.Drawing.Bitmap
         ' Scales the image to fit a 240 x 264 area, keeping its aspect ratio, then sizes and
         ' centres PictureBox4 to match. Small images are scaled up as well as down.
-        Dim fs = New System.IO.FileStream(s1, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        Dim bgImage As New Bitmap(fs)
-        fs.Close()
+        Dim bgImage As Bitmap
+        Using fs = New System.IO.FileStream(s1, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            bgImage = New Bitmap(fs)
+        End Using
 
         Dim gr As Graphics
         Dim aa As Short = CType(bgImage.Width, Short)
@@ -290,6 +292,7 @@ Partial Public Class DalderixClient
         PictureBox4.Location = pnt
 
         gr.Dispose()
+        bgImage.Dispose()
 
         Return bmp
 

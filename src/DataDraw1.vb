@@ -10,7 +10,7 @@ Imports System.IO
 
 Public Class DataDraw1
 
-    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)> _
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)> _
     Public Structure SHFILEINFO
         Public hIcon As IntPtr ' : icon 
         Public iIcon As Integer ' : icoIndex 
@@ -24,13 +24,17 @@ Public Class DataDraw1
 
 
     Private nIndex = 0
-    <DllImport("coredll", EntryPoint:="SHGetFileInfo", SetLastError:=True, charset:=CharSet.Ansi, ExactSpelling:=True)> _
+    <DllImport("coredll", EntryPoint:="SHGetFileInfo", SetLastError:=True, charset:=CharSet.Unicode, ExactSpelling:=True)> _
     Public Shared Function SHGetFileInfo(<MarshalAs(UnmanagedType.VBByRefStr)> ByRef pszPath As String _
                                          , ByVal dwFileAttributes As Integer _
                                          , ByRef psfi As SHFILEINFO _
                                          , ByVal cbFileInfo As Integer _
                                          , ByVal uFlags As Integer) As IntPtr
 
+    End Function
+
+    <DllImport("coredll", SetLastError:=True)> _
+    Public Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
     End Function
 
     Private Const SHGFI_ICON As Integer = &H100
@@ -93,6 +97,10 @@ Public Class DataDraw1
                     Dim dp2 As Integer = 0
                     Dim dz1 As Integer = 0
                     Dim dz As Integer
+                    ' Fields that this row does not give stay empty, not the last row's.
+                    For a As Short = 0 To 55
+                        Dis(a) = ""
+                    Next
                     ' Split the row on "^" into Dis(0), Dis(1), and so on. Text after the last
                     ' caret is dropped, and at most 50 fields (0 to 49) are read. "x^^y" gives "x"
                     ' and "".
@@ -152,9 +160,13 @@ Public Class DataDraw1
 
                         hr1 = SHGetFileInfo(t1, 0, FileInfo, Marshal.SizeOf(FileInfo), SHGFI_ICON Or SHGFI_SMALLICON)
 
-                        Dim icon1 As System.Drawing.Icon = System.Drawing.Icon.FromHandle(FileInfo.hIcon)
-                        g.DrawIcon(icon1, 1, CShort(WideCount * j) + 21)
-                        icon1 = Nothing : hr1 = Nothing
+                        ' A failed call gives no icon; the icon the shell made is destroyed once drawn.
+                        If hr1 <> IntPtr.Zero Then
+                            Dim icon1 As System.Drawing.Icon = System.Drawing.Icon.FromHandle(FileInfo.hIcon)
+                            g.DrawIcon(icon1, 1, CShort(WideCount * j) + 21)
+                            DestroyIcon(FileInfo.hIcon)
+                            icon1 = Nothing : hr1 = Nothing
+                        End If
                     Else
                         t1 = AryFile(0)
                         Dim t3 As String = t1.Substring(0, 1)
@@ -169,9 +181,13 @@ Public Class DataDraw1
 
                         hr1 = SHGetFileInfo(t1, 0, FileInfo, Marshal.SizeOf(FileInfo), SHGFI_ICON Or SHGFI_SMALLICON)
 
-                        Dim icon1 As System.Drawing.Icon = System.Drawing.Icon.FromHandle(FileInfo.hIcon)
-                        g.DrawIcon(icon1, 1, CShort(WideCount * j) + 21)
-                        icon1 = Nothing : hr1 = Nothing
+                        ' A failed call gives no icon; the icon the shell made is destroyed once drawn.
+                        If hr1 <> IntPtr.Zero Then
+                            Dim icon1 As System.Drawing.Icon = System.Drawing.Icon.FromHandle(FileInfo.hIcon)
+                            g.DrawIcon(icon1, 1, CShort(WideCount * j) + 21)
+                            DestroyIcon(FileInfo.hIcon)
+                            icon1 = Nothing : hr1 = Nothing
+                        End If
 
                     End If
 
@@ -191,12 +207,11 @@ Public Class DataDraw1
                         If d2 = "f" Then
                             d1 = Dis(3)
                             ' Bytes are rounded up to whole KB: 1500 bytes gives 1 plus 1 for the
-                            ' remainder, so "2KB". A zero size formats as an empty number, leaving
-                            ' just "KB".
+                            ' remainder, so "2KB". A zero size shows "0KB".
                             hh = Fix(CInt(d1) / 1024)
                             mlen = CInt(d1) Mod 1024
                             If mlen > 0 Then hh = hh + 1
-                            d2 = Format(hh, "###,###,###,###")
+                            d2 = Format(hh, "###,###,###,##0")
                             d1 = d2 & "KB"
                             sz1 = g.MeasureString(d1, Mfont)
                             br = New SolidBrush(Color.DarkRed)
@@ -223,8 +238,9 @@ Public Class DataDraw1
                         tgg.Clear()
                         If System.IO.File.Exists(t1) Then
                             Dim rect1 As Rectangle = New Rectangle(208, CShort(WideCount * j) + 21, 16, 16)
+                            Dim bsa As FileStream = Nothing
                             Try
-                                Dim bsa As New FileStream(t1, System.IO.FileMode.Open, IO.FileAccess.Read)
+                                bsa = New FileStream(t1, System.IO.FileMode.Open, IO.FileAccess.Read)
                                 Dim img As Bitmap
 
                                 ' Only files under 100200 bytes are decoded and scaled into the
@@ -235,18 +251,20 @@ Public Class DataDraw1
                                     img = New Bitmap(bsa)
                                     Dim rect_orig As New Rectangle(0, 0, img.Width, img.Height)
                                     g.DrawImage(img, rect1, rect_orig, GraphicsUnit.Pixel)
+                                    img.Dispose()
                                 Else
                                     Dim fs As New FileStream(OpenDataDirData & "\morethan10016.jpg", FileMode.Open, FileAccess.Read)
                                     b = New Bitmap(fs)
                                     fs.Close()
                                     g.DrawImage(b, 208, CShort(WideCount * j) + 21)
+                                    b.Dispose()
                                 End If
 
                                 bsa.Close()
 
                                 img = Nothing
                             Catch eee As Exception
-
+                                If Not bsa Is Nothing Then bsa.Close()
                             End Try
                         End If
 

@@ -111,6 +111,10 @@ ByVal uFlags As Integer) As IntPtr
 
                     Sqs = Sqs + 1
                     Rso = DisPlayNo1(Ss2)
+                    ' Fields that this row does not give stay empty, not the last row's.
+                    For sd1 = 0 To 55
+                        Sj1(sd1) = ""
+                    Next
                     Ruf = 0
                     Rsn = 0
                     sd1 = 0
@@ -207,6 +211,7 @@ ByVal uFlags As Integer) As IntPtr
                         imgfile = New System.Drawing.Bitmap(fs)
                         fs.Close()
                         Smgr.DrawImage(imgfile, 1, LineSep * s2 + 21)
+                        imgfile.Dispose()
 
                     Else
                         Dim img8 As String
@@ -238,6 +243,7 @@ ByVal uFlags As Integer) As IntPtr
                         imgfile = New System.Drawing.Bitmap(fs)
                         fs.Close()
                         Smgr.DrawImage(imgfile, 1, LineSep * s2 + 21)
+                        imgfile.Dispose()
 
                         Try
                         Catch ex As Exception
@@ -277,7 +283,7 @@ ByVal uFlags As Integer) As IntPtr
                             If ii > 0 Then
                                 i = i + 1
                             End If
-                            s2b = Format(i, "###,###,###,###")
+                            s2b = Format(i, "###,###,###,##0")
                             s2a = s2b & "KB"
                             sz1 = Smgr.MeasureString(s2a, fm)
                             TsC = New SolidBrush(Color.DarkRed)

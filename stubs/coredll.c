@@ -1,8 +1,9 @@
 /*
  * Stand-in for coredll, the Windows CE system library, built as libcoredll.so beside ValvoDex.exe.
  * Only the entries that the program's jobs call:
- *   SHGetFileInfo   a blank 16 x 16 icon for every file (a GDI+ image made by libgdiplus, which
- *                   Mono's Icon.FromHandle takes)
+ *   SHGetFileInfo   a new blank 16 x 16 icon for every file (a GDI+ image made by libgdiplus,
+ *                   which Mono's Icon.FromHandle takes)
+ *   DestroyIcon     frees such an icon
  *   SendMessage     a no-op that answers 0
  *   KernelIoControl IOCTL_HAL_GET_DEVICEID: a DEVICE_ID record whose preset ID (10 bytes) and
  *                   platform ID (6 bytes) come from this machine's identity
@@ -30,19 +31,29 @@ typedef struct {
     int dwAttributes;
 } SHFILEINFO;
 
-void *SHGetFileInfo(const char *path, int attributes, SHFILEINFO *info, int size, int flags)
+static void *gdiplus(const char *name)
 {
-    static void *icon;
-    if (!icon) {
-        void *gdiplus = dlopen("libgdiplus.so.0", RTLD_LAZY);
-        int (*create)(int, int, int, int, void *, void **) =
-            gdiplus ? (int (*)(int, int, int, int, void *, void **))dlsym(gdiplus, "GdipCreateBitmapFromScan0") : NULL;
-        if (create)
-            create(16, 16, 0, 0x26200A, NULL, &icon); /* PixelFormat32bppARGB */
-    }
-    info->hIcon = icon;
+    static void *library;
+    if (!library)
+        library = dlopen("libgdiplus.so.0", RTLD_LAZY);
+    return library ? dlsym(library, name) : NULL;
+}
+
+void *SHGetFileInfo(const unsigned short *path, int attributes, SHFILEINFO *info, int size, int flags)
+{
+    int (*create)(int, int, int, int, void *, void **) =
+        (int (*)(int, int, int, int, void *, void **))gdiplus("GdipCreateBitmapFromScan0");
+    info->hIcon = NULL;
+    if (create)
+        create(16, 16, 0, 0x26200A, NULL, &info->hIcon); /* PixelFormat32bppARGB */
     info->iIcon = 0;
-    return (void *)1;
+    return info->hIcon;
+}
+
+int DestroyIcon(void *icon)
+{
+    int (*dispose)(void *) = (int (*)(void *))gdiplus("GdipDisposeImage");
+    return dispose && dispose(icon) == 0;
 }
 
 int SendMessage(void *window, int message, int wParam, int lParam)
