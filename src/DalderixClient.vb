@@ -401,7 +401,7 @@ Partial Public Class DalderixClient
     Private Const ERROR_NOT_SUPPORTED As Integer = 50
     Private Const ERROR_INSUFFICIENT_BUFFER As Integer = 122
 
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Public Declare Function timeGetTime Lib "winmm.dll" () As Integer
     ''' <summary>
     ''' Declared as a class rather than a structure, so passing it ByVal still hands the native call
     ''' a pointer to these fields. Turning it into a Structure would also need ByRef on the import.

@@ -31,7 +31,7 @@ Public NotInheritable Class MarshalPda
         End Function
 
         <DllImport("coredll.dll", SetLastError:=True)> _
-        Public Shared Function LocalReAlloc(ByVal hMem As IntPtr, ByVal uBytes As Long, ByVal fuFlags As Long) As IntPtr
+        Public Shared Function LocalReAlloc(ByVal hMem As IntPtr, ByVal uBytes As Integer, ByVal fuFlags As Integer) As IntPtr
 
     End Function
 

@@ -146,6 +146,7 @@ Module Module1
             FileSize = 0
             S3 = New System.IO.StreamReader(file4, System.Text.Encoding.UTF8)
             FileSize = S3.BaseStream.Length
+            S3.Close()
 
             S3 = New System.IO.StreamReader(file4, System.Text.Encoding.UTF8)
 
@@ -181,6 +182,7 @@ i1:             S3.BaseStream.Seek(Rtr3, IO.SeekOrigin.Begin)
 
                     If (Rtr3 + ItemCount) < FileSize Then
                         LineO = (Rtr3 + ItemCount) - 1
+                        S3.Close()
                         S3 = New System.IO.StreamReader(file4, System.Text.Encoding.UTF8)
 
                         ' Walks back to the previous LF but not below byte 3. If none is found,
@@ -194,6 +196,7 @@ i1:             S3.BaseStream.Seek(Rtr3, IO.SeekOrigin.Begin)
                             End If
                         Next
 
+                        S3.Close()
                         S3 = New System.IO.StreamReader(file4, System.Text.Encoding.UTF8)
                         S3.BaseStream.Position = ztx + 1
 
