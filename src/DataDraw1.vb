@@ -67,10 +67,6 @@ Public Class DataDraw1
         Dim d2 As String
 
         Dim Dis(55) As String
-
-        For a As Short = 0 To 55
-            Dis(a) = ""
-        Next
         Dim da1(20) As String
         Dim dw(20) As Short
         Dim j As Short = 0

@@ -75,9 +75,6 @@ ByVal uFlags As Integer) As IntPtr
         Dim s2 As Int16
         Dim sd1, Rsn, Ruf, sqs1 As Integer
         Dim Rso As String
-        For s2 = 0 To 55
-            Sj1(s2) = ""
-        Next
         s2 = 0
         Dim Sqs As Integer
         Dim s2b As String

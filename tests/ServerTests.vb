@@ -81,8 +81,9 @@ Public Class ServerTests
         WaitFor(Function() False, 0.3)
         Using Client As New Net.Sockets.TcpClient("127.0.0.1", S.ServerListPort)
             Dim Reader As New StreamReader(Client.GetStream())
+            Dim Writer As New StreamWriter(Client.GetStream()) With {.AutoFlush = True}
             Reader.ReadLine()
-            Client.GetStream().Write(Text.Encoding.ASCII.GetBytes("TREC" & vbCrLf), 0, 6)
+            Writer.Write("TREC" & vbCrLf)
             Assert.StartsWith("200 ", Reader.ReadLine())
             Assert.Null(Reader.ReadLine())
         End Using
