@@ -144,9 +144,9 @@ Partial Public Class DalderixClient
             End If
             Dim Reader2 As StreamReader
             Reader2 = New StreamReader(OpenDataDirTemp & "\DalderixFTPClentSetLang.txt", System.Text.Encoding.UTF8)
-            ' An empty file makes ReadLine return Nothing, so ToString throws, and ThisYear keeps
+            ' An empty file makes ReadLine return Nothing, so ToString throws, and LanguageCode keeps
             ' whatever value it already had.
-            ThisYear = Reader2.ReadLine.ToString
+            LanguageCode = Reader2.ReadLine.ToString
             Reader2.Close()
         Catch ex As Exception
         End Try
@@ -183,7 +183,7 @@ Partial Public Class DalderixClient
         List1.Clear()
         D1 = New Random
 
-        CheckS(ThisYear)
+        CheckS(LanguageCode)
         Dim RegKey1 As OpenNETCF.Win32.RegistryKey
         Try
             RegKey1 = OpenNETCF.Win32.Registry.CurrentUser.OpenSubKey("Software\DalderixFTP\subkey", False)
@@ -337,7 +337,7 @@ Partial Public Class DalderixClient
                         NoReg = 2
                     End If
                     If NoReg = 2 Then
-                        ThisLine = FillerSeqNoAdd("expired", ThisYear)
+                        ThisLine = FillerSeqNoAdd("expired", LanguageCode)
                         Me.Text = ThisLine
                     Else
                         ' Days left must be within -1 to 20. A start date more than 5 days in the
@@ -346,22 +346,22 @@ Partial Public Class DalderixClient
                         StrIDLength = CShort(DateDiff(DateInterval.Day, Now.Date, TodayDate))
                         If StrIDLength > 20 Or StrIDLength < -1 Then
                             NoReg = 2
-                            ThisLine = FillerSeqNoAdd("expired", ThisYear)
+                            ThisLine = FillerSeqNoAdd("expired", LanguageCode)
                             Me.Text = ThisLine
                         Else
                             ' The title shows the days left, for example "(12 Day)" after the
                             ' translated trial text.
-                            ThisLine = FillerSeqNoAdd("trial", ThisYear) & "(" & StrIDLength & " Day)"
+                            ThisLine = FillerSeqNoAdd("trial", LanguageCode) & "(" & StrIDLength & " Day)"
                             Me.Text = ThisLine
                         End If
                     End If
                 Catch ex As Exception
                     NoReg = 2
-                    ThisLine = FillerSeqNoAdd("expired", ThisYear)
+                    ThisLine = FillerSeqNoAdd("expired", LanguageCode)
                     Me.Text = ThisLine
                 End Try
             Else
-                ThisLine = FillerSeqNoAdd("DalderixFTP", ThisYear)
+                ThisLine = FillerSeqNoAdd("DalderixFTP", LanguageCode)
                 Me.Text = ThisLine
             End If
             PictureBox1.Image = MakeBitmap6(S1)
@@ -382,7 +382,7 @@ Partial Public Class DalderixClient
             ShowWaitCursor1()
         Catch ex As Exception
             ShowWaitCursor1()
-            ThisLine = FillerSeqNoAdd("trial", ThisYear)
+            ThisLine = FillerSeqNoAdd("trial", LanguageCode)
             Me.Text = ThisLine
             NoReg = 1
         End Try
@@ -393,48 +393,48 @@ Partial Public Class DalderixClient
     ''' these handlers writes the language file.
     ''' </summary>
     Private Sub MenuItem55_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem55.Click
-        ThisYear = "(E)"
-        CheckS(ThisYear)
+        LanguageCode = "(E)"
+        CheckS(LanguageCode)
     End Sub
 
     Private Sub MenuItem56_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem56.Click
-        ThisYear = "(F)"
-        CheckS(ThisYear)
+        LanguageCode = "(F)"
+        CheckS(LanguageCode)
     End Sub
 
     Private Sub MenuItem57_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem57.Click
-        ThisYear = "(G)"
-        CheckS(ThisYear)
+        LanguageCode = "(G)"
+        CheckS(LanguageCode)
     End Sub
 
     Private Sub MenuItem58_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem58.Click
-        ThisYear = "(I)"
-        CheckS(ThisYear)
+        LanguageCode = "(I)"
+        CheckS(LanguageCode)
     End Sub
 
     Private Sub MenuItem59_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem59.Click
-        ThisYear = "(S)"
-        CheckS(ThisYear)
+        LanguageCode = "(S)"
+        CheckS(LanguageCode)
     End Sub
 
     Private Sub MenuItem60_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem60.Click
-        ThisYear = "(P)"
-        CheckS(ThisYear)
+        LanguageCode = "(P)"
+        CheckS(LanguageCode)
     End Sub
 
     Private Sub MenuItem61_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem61.Click
-        ThisYear = "(J)"
-        CheckS(ThisYear)
+        LanguageCode = "(J)"
+        CheckS(LanguageCode)
     End Sub
 
     Private Sub MenuItem62_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem62.Click
-        ThisYear = "(T)"
-        CheckS(ThisYear)
+        LanguageCode = "(T)"
+        CheckS(LanguageCode)
     End Sub
 
     Private Sub MenuItem63_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem63.Click
-        ThisYear = "(C)"
-        CheckS(ThisYear)
+        LanguageCode = "(C)"
+        CheckS(LanguageCode)
     End Sub
     ''' <summary>
     ''' Clears the check mark on all nine language menu items.

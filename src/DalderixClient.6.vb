@@ -7,7 +7,7 @@ Partial Public Class DalderixClient
 
     Private Sub MenuItem113_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem113.Click
         If NoReg = 2 Then
-            Filler = FillerSeqNoAdd("The program is expired", ThisYear)
+            Filler = FillerSeqNoAdd("The program is expired", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -57,11 +57,11 @@ Partial Public Class DalderixClient
                 LineNOC1 = 0
             Else
                 LineNOC1 = 0
-                Filler = FillerSeqNoAdd("File not found", ThisYear)
+                Filler = FillerSeqNoAdd("File not found", LanguageCode)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             End If
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Network connect fail", ThisYear)
+            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
         End Try
 
@@ -177,7 +177,7 @@ Partial Public Class DalderixClient
         Do
             Array.Clear(m_aBuffer, 0, m_aBuffer.Length)
             bytesRead = clientSocket.Receive(m_aBuffer, m_aBuffer.Length, 0)
-            If ThisYear = "(J)" Or ThisYear = "(C)" Or ThisYear = "(T)" Then
+            If LanguageCode = "(J)" Or LanguageCode = "(C)" Or LanguageCode = "(T)" Then
                 m_sMes = m_sMes + Encoding.Default.GetString(m_aBuffer, 0, bytesRead)
             Else
                 m_sMes = m_sMes + ASCII.GetString(m_aBuffer, 0, bytesRead)

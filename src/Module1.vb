@@ -1,5 +1,5 @@
 Module Module1
-    Public ThisYear As String
+    Public LanguageCode As String
     Public OpenDataDir As String
     Public OpenDataDirTemp As String
     Public OpenDataDirData As String
