@@ -337,7 +337,7 @@ Partial Public Class DalderixClient
                         NoReg = 2
                     End If
                     If NoReg = 2 Then
-                        ThisLine = FillerSeqNoAdd("expired", LanguageCode)
+                        ThisLine = Translate("expired", LanguageCode)
                         Me.Text = ThisLine
                     Else
                         ' Days left must be within -1 to 20. A start date more than 5 days in the
@@ -346,22 +346,22 @@ Partial Public Class DalderixClient
                         StrIDLength = CShort(DateDiff(DateInterval.Day, Now.Date, TodayDate))
                         If StrIDLength > 20 Or StrIDLength < -1 Then
                             NoReg = 2
-                            ThisLine = FillerSeqNoAdd("expired", LanguageCode)
+                            ThisLine = Translate("expired", LanguageCode)
                             Me.Text = ThisLine
                         Else
                             ' The title shows the days left, for example "(12 Day)" after the
                             ' translated trial text.
-                            ThisLine = FillerSeqNoAdd("trial", LanguageCode) & "(" & StrIDLength & " Day)"
+                            ThisLine = Translate("trial", LanguageCode) & "(" & StrIDLength & " Day)"
                             Me.Text = ThisLine
                         End If
                     End If
                 Catch ex As Exception
                     NoReg = 2
-                    ThisLine = FillerSeqNoAdd("expired", LanguageCode)
+                    ThisLine = Translate("expired", LanguageCode)
                     Me.Text = ThisLine
                 End Try
             Else
-                ThisLine = FillerSeqNoAdd("DalderixFTP", LanguageCode)
+                ThisLine = Translate("DalderixFTP", LanguageCode)
                 Me.Text = ThisLine
             End If
             PictureBox1.Image = MakeBitmap6(S1)
@@ -382,7 +382,7 @@ Partial Public Class DalderixClient
             ShowWaitCursor1()
         Catch ex As Exception
             ShowWaitCursor1()
-            ThisLine = FillerSeqNoAdd("trial", LanguageCode)
+            ThisLine = Translate("trial", LanguageCode)
             Me.Text = ThisLine
             NoReg = 1
         End Try

@@ -39,19 +39,19 @@ Partial Public Class DalderixClient
                 MenuItem63.Checked = True
         End Select
 
-        MenuItem1.Text = FillerSeqNoAdd("Done", LanguageCode)
-        MenuItem2.Text = FillerSeqNoAdd("Menu", LanguageCode)
-        MenuItem18.Text = FillerSeqNoAdd("Connect", LanguageCode)
-        MenuItem15.Text = FillerSeqNoAdd("About", LanguageCode)
-        MenuItem53.Text = FillerSeqNoAdd("Language", LanguageCode)
-        MenuItem21.Text = FillerSeqNoAdd("Register", LanguageCode)
-        MenuItem4.Text = FillerSeqNoAdd("Run Server", LanguageCode)
+        MenuItem1.Text = Translate("Done", LanguageCode)
+        MenuItem2.Text = Translate("Menu", LanguageCode)
+        MenuItem18.Text = Translate("Connect", LanguageCode)
+        MenuItem15.Text = Translate("About", LanguageCode)
+        MenuItem53.Text = Translate("Language", LanguageCode)
+        MenuItem21.Text = Translate("Register", LanguageCode)
+        MenuItem4.Text = Translate("Run Server", LanguageCode)
 
-        Label1.Text = FillerSeqNoAdd("Ip Address", LanguageCode)
-        Label2.Text = FillerSeqNoAdd("Port", LanguageCode)
-        Label3.Text = FillerSeqNoAdd("User ID", LanguageCode)
-        Label4.Text = FillerSeqNoAdd("Pass Word", LanguageCode)
-        Smes1 = FillerSeqNoAdd("Information", LanguageCode)
+        Label1.Text = Translate("Ip Address", LanguageCode)
+        Label2.Text = Translate("Port", LanguageCode)
+        Label3.Text = Translate("User ID", LanguageCode)
+        Label4.Text = Translate("Pass Word", LanguageCode)
+        Smes1 = Translate("Information", LanguageCode)
 
         Select Case Language
             Case "(E)"
@@ -196,7 +196,7 @@ Partial Public Class DalderixClient
             ' preview never opens.
             If intx1 = 0 Then
                 ShowWaitCursor1()
-                Filler = FillerSeqNoAdd("File not found", LanguageCode) & "(" & FillerSeqNoAdd("Unseleted", LanguageCode) & ")"
+                Filler = Translate("File not found", LanguageCode) & "(" & Translate("Unseleted", LanguageCode) & ")"
                 MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
                 Exit Sub
             End If
@@ -227,7 +227,7 @@ Partial Public Class DalderixClient
             pnt5.Y = 0
             Panel5.Location = pnt5
             Panel5.Visible = True
-            MenuItem16.Text = FillerSeqNoAdd("Done", LanguageCode)
+            MenuItem16.Text = Translate("Done", LanguageCode)
             Panel2.Visible = False
             ' Tab3 = 8 tells MenuItem16 to return to Panel2 and MainMenu4 instead of the main
             ' panel.
@@ -235,7 +235,7 @@ Partial Public Class DalderixClient
             Me.Menu = Me.MainMenu5
         Catch ex As Exception
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Cannot open file", LanguageCode)
+            Filler = Translate("Cannot open file", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
         End Try
     End Sub
@@ -307,7 +307,7 @@ Partial Public Class DalderixClient
         pnt4.Y = 0
         PanelP2.Location = pnt4
         PanelP2.Visible = True
-        MenuItem16.Text = FillerSeqNoAdd("Done", LanguageCode)
+        MenuItem16.Text = Translate("Done", LanguageCode)
         Panel1.Visible = False
         Tab3 = 15
         Me.Menu = Me.MainMenu5
@@ -347,7 +347,7 @@ Partial Public Class DalderixClient
         Label19.Text = "File: DalderixFTPTranslate.txt"
         Panel3.Location = pnt3
         Panel3.Visible = True
-        MenuItem16.Text = FillerSeqNoAdd("Done", LanguageCode)
+        MenuItem16.Text = Translate("Done", LanguageCode)
         Tab3 = 17
         Menu = Me.MainMenu5
         Label11.Focus()
@@ -372,13 +372,13 @@ Partial Public Class DalderixClient
         FillerSt = sr1.ReadLine.ToString
         sr1.Close()
         Label7.Text = FillerSt
-        Label6.Text = FillerSeqNoAdd("Pocket Pc ID", LanguageCode)
+        Label6.Text = Translate("Pocket Pc ID", LanguageCode)
         pnt4.X = 0
         pnt4.Y = 0
         PanelP1.Location = pnt4
         PanelP1.Visible = True
-        MenuItem7.Text = FillerSeqNoAdd("Done", LanguageCode)
-        MenuItem9.Text = FillerSeqNoAdd("Submit", LanguageCode)
+        MenuItem7.Text = Translate("Done", LanguageCode)
+        MenuItem9.Text = Translate("Submit", LanguageCode)
         Panel1.Visible = False
         Menu = MainMenu3
         TextBox15.Focus()
@@ -412,7 +412,7 @@ Partial Public Class DalderixClient
         For LY14 = 0 To FillerText1.Length - 1
             Filler = Asc(FillerText1.Substring(LY14, 1))
             If Filler < Asc("0") Or Filler > Asc("9") Then
-                Filler1 = FillerSeqNoAdd("Only numeric character", LanguageCode)
+                Filler1 = Translate("Only numeric character", LanguageCode)
                 MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
                 Exit Sub
             End If
@@ -420,7 +420,7 @@ Partial Public Class DalderixClient
         ' The digit check runs before the length check, so an empty entry gets the "Only 10
         ' numerics" message.
         If FillerText1.Length <> 10 Then
-            Filler1 = FillerSeqNoAdd("Only 10 numerics", LanguageCode)
+            Filler1 = Translate("Only 10 numerics", LanguageCode)
             MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -428,7 +428,7 @@ Partial Public Class DalderixClient
         FillRegText = TextBox15.Text
         ' A key equal to OverSeqno is refused before any calculation.
         If FillRegText = OverSeqno Then
-            Filler1 = FillerSeqNoAdd("the registration key was used", LanguageCode)
+            Filler1 = Translate("the registration key was used", LanguageCode)
             MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -516,7 +516,7 @@ Partial Public Class DalderixClient
             NoReg = 0
         End If
         If NoReg = 1 Then
-            Filler1 = FillerSeqNoAdd("Register incorrect", LanguageCode)
+            Filler1 = Translate("Register incorrect", LanguageCode)
             MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -555,13 +555,13 @@ Partial Public Class DalderixClient
             rk1.SetValue("date", Seq)
             rk1.Close()
             NoReg = 0
-            Filler1 = FillerSeqNoAdd("Register successful", LanguageCode)
+            Filler1 = Translate("Register successful", LanguageCode)
             MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
             ' The application exits after a successful registration.
             Application.Exit()
         Catch ex As Exception
             TextBox15.Text = ""
-            Filler1 = FillerSeqNoAdd("Register incorrect", LanguageCode)
+            Filler1 = Translate("Register incorrect", LanguageCode)
             MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
         End Try
 

@@ -37,7 +37,7 @@ Partial Public Class DalderixClient
         Filler101 = New Font("Arial", 12, FontStyle.Regular)
         Me.ListView1.Font = Filler101
         Me.ListView1.FullRowSelect = True
-        FillerS = FillerSeqNoAdd(Strt2, LanguageCode)
+        FillerS = Translate(Strt2, LanguageCode)
         Me.ListView1.Columns.Add(New ColHeader(FillerS, 238, HorizontalAlignment.Left, True))
         FillerS = ","
         Me.ListView1.Items().Clear()
@@ -59,9 +59,9 @@ Partial Public Class DalderixClient
                 End If
             Loop While Filler4 >= 0
         End If
-        Me.MenuItem10.Text = FillerSeqNoAdd("Done", LanguageCode)
-        Me.MenuItem28.Text = FillerSeqNoAdd("Return", LanguageCode)
-        Filler = FillerSeqNoAdd(Strt2, LanguageCode)
+        Me.MenuItem10.Text = Translate("Done", LanguageCode)
+        Me.MenuItem28.Text = Translate("Return", LanguageCode)
+        Filler = Translate(Strt2, LanguageCode)
         Me.Menu = MainMenu2
         ' The column title is followed by the number of loaded values.
         Me.ListView1.Columns.Item(0).Text = Filler & Me.ListView1.Items.Count
@@ -481,7 +481,7 @@ Partial Public Class DalderixClient
     End Function
     Private Sub MenuItem11_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
         If NoReg = 2 Then
-            Filler = FillerSeqNoAdd("The program is expired", LanguageCode)
+            Filler = Translate("The program is expired", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -490,7 +490,7 @@ Partial Public Class DalderixClient
         If AryFile.Count > FillerSortby.Length Then
             Dim s1 As String
             Dim a2 As Short
-            s1 = FillerSeqNoAdd("File not selected. Press Enter to select file.", LanguageCode)
+            s1 = Translate("File not selected. Press Enter to select file.", LanguageCode)
             a2 = MsgBox(s1, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -515,13 +515,13 @@ Partial Public Class DalderixClient
         If Filler3 = 0 Then
             Dim s1 As String
             Dim a2 As Short
-            s1 = FillerSeqNoAdd("File not selected. Press Enter to select file.", LanguageCode)
+            s1 = Translate("File not selected. Press Enter to select file.", LanguageCode)
             a2 = MsgBox(s1, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
         Dim Filler7 As String
         Dim Filler10 As Short
-        Filler7 = FillerSeqNoAdd("Do you want to Upload?", LanguageCode)
+        Filler7 = Translate("Do you want to Upload?", LanguageCode)
         Filler10 = MsgBox(Filler7, MsgBoxStyle.YesNo, Smes1)
         ' A value of 7 means the user answered No.
         If Filler10 = 7 Then Exit Sub
@@ -593,7 +593,7 @@ Partial Public Class DalderixClient
             Next
         Catch ex As Exception
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("The selected file cannot be opened", LanguageCode)
+            Filler = Translate("The selected file cannot be opened", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             ' Every exit path puts the window title back to what it was before "Sending..".
             Me.Text = Filler6
@@ -627,7 +627,7 @@ Partial Public Class DalderixClient
                         Call UploadFile(Filler13, False)
                         If RunEr = 1 Then
                             ShowWaitCursor1()
-                            Filler = FillerSeqNoAdd("Access is denied", LanguageCode)
+                            Filler = Translate("Access is denied", LanguageCode)
                             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
                             Me.Text = Filler6
                             Exit Sub
@@ -651,12 +651,12 @@ Partial Public Class DalderixClient
             LineNOa1 = 1
             InitDraw31()
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Transfer successful", LanguageCode)
+            Filler = Translate("Transfer successful", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Me.Text = Filler6
         Catch ex As Exception
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+            Filler = Translate("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Me.Text = Filler6
         End Try

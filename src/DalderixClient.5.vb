@@ -284,7 +284,7 @@ Partial Public Class DalderixClient
         Dim sno As Integer
         Dim Stitle As String
 
-        Stitle = FillerSeqNoAdd("Note:The charge for the connection to the network", LanguageCode)
+        Stitle = Translate("Note:The charge for the connection to the network", LanguageCode)
         i = MsgBox(Stitle, MsgBoxStyle.YesNo, Smes1)
         If i = MsgBoxResult.No Then
             Exit Sub
@@ -316,7 +316,7 @@ Partial Public Class DalderixClient
                     ShowWaitCursor1()
                     req = Nothing
                     req1 = Nothing
-                    Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+                    Filler = Translate("Network connect fail", LanguageCode)
                     MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
                     Exit Sub
                 End Try
@@ -324,8 +324,8 @@ Partial Public Class DalderixClient
 
         End If
 
-        FillerS4 = FillerSeqNoAdd("Local", LanguageCode)
-        FillerS3 = FillerSeqNoAdd("Romote", LanguageCode)
+        FillerS4 = Translate("Local", LanguageCode)
+        FillerS3 = Translate("Romote", LanguageCode)
 
         Run3 = 0
         Run4 = 0
@@ -364,21 +364,21 @@ Partial Public Class DalderixClient
             LineNOa1 = 1
             InitDraw31()
 
-            MenuItem20.Text = FillerSeqNoAdd("Done", LanguageCode)
-            MenuItem23.Text = FillerSeqNoAdd("Menu", LanguageCode)
-            MenuItem24.Text = FillerSeqNoAdd("Download", LanguageCode)
-            MenuItem26.Text = FillerSeqNoAdd("Delete", LanguageCode) + "(" + FillerS3 + ")"
-            MenuItem29.Text = FillerSeqNoAdd("ReName", LanguageCode) + "(" + FillerS3 + ")"
-            MenuItem32.Text = FillerSeqNoAdd("CreateDirectory", LanguageCode) + "(" + FillerS3 + ")"
-            MenuItem33.Text = FillerSeqNoAdd("RemoveDirectory", LanguageCode) + "(" + FillerS3 + ")"
-            MenuItem34.Text = FillerSeqNoAdd("All Selected", LanguageCode) + "(" + FillerS3 + ")"
-            MenuItem35.Text = FillerSeqNoAdd("All Unselected", LanguageCode) + "(" + FillerS3 + ")"
-            MenuItem11.Text = FillerSeqNoAdd("Upload", LanguageCode)
-            MenuItem3.Text = FillerSeqNoAdd("All Selected", LanguageCode) + "(" + FillerS4 + ")"
-            MenuItem5.Text = FillerSeqNoAdd("All Unselected", LanguageCode) + "(" + FillerS4 + ")"
-            MenuItem8.Text = FillerSeqNoAdd("View", LanguageCode) + "(" + FillerS4 + "-" + FillerSeqNoAdd("Cursor", LanguageCode) + ")"
-            MenuItem12.Text = FillerSeqNoAdd("File", LanguageCode)
-            MenuItem113.Text = FillerSeqNoAdd("Record", LanguageCode) + "(" + FillerS3 + ")"
+            MenuItem20.Text = Translate("Done", LanguageCode)
+            MenuItem23.Text = Translate("Menu", LanguageCode)
+            MenuItem24.Text = Translate("Download", LanguageCode)
+            MenuItem26.Text = Translate("Delete", LanguageCode) + "(" + FillerS3 + ")"
+            MenuItem29.Text = Translate("ReName", LanguageCode) + "(" + FillerS3 + ")"
+            MenuItem32.Text = Translate("CreateDirectory", LanguageCode) + "(" + FillerS3 + ")"
+            MenuItem33.Text = Translate("RemoveDirectory", LanguageCode) + "(" + FillerS3 + ")"
+            MenuItem34.Text = Translate("All Selected", LanguageCode) + "(" + FillerS3 + ")"
+            MenuItem35.Text = Translate("All Unselected", LanguageCode) + "(" + FillerS3 + ")"
+            MenuItem11.Text = Translate("Upload", LanguageCode)
+            MenuItem3.Text = Translate("All Selected", LanguageCode) + "(" + FillerS4 + ")"
+            MenuItem5.Text = Translate("All Unselected", LanguageCode) + "(" + FillerS4 + ")"
+            MenuItem8.Text = Translate("View", LanguageCode) + "(" + FillerS4 + "-" + Translate("Cursor", LanguageCode) + ")"
+            MenuItem12.Text = Translate("File", LanguageCode)
+            MenuItem113.Text = Translate("Record", LanguageCode) + "(" + FillerS3 + ")"
 
             Panel2.Location = D1
             Panel2.Visible = True
@@ -389,7 +389,7 @@ Partial Public Class DalderixClient
             Tab2 = 18
         Catch ex As Exception
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+            Filler = Translate("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
         End Try
 
@@ -668,7 +668,7 @@ Partial Public Class DalderixClient
         Catch ex As Exception
             ShowWaitCursor1()
 
-            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+            Filler = Translate("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
         End Try
     End Sub

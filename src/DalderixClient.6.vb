@@ -7,7 +7,7 @@ Partial Public Class DalderixClient
 
     Private Sub MenuItem113_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem113.Click
         If NoReg = 2 Then
-            Filler = FillerSeqNoAdd("The program is expired", LanguageCode)
+            Filler = Translate("The program is expired", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -57,11 +57,11 @@ Partial Public Class DalderixClient
                 LineNOC1 = 0
             Else
                 LineNOC1 = 0
-                Filler = FillerSeqNoAdd("File not found", LanguageCode)
+                Filler = Translate("File not found", LanguageCode)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             End If
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+            Filler = Translate("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
         End Try
 

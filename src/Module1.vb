@@ -66,12 +66,12 @@ Module Module1
 
     ''' <summary>
     ''' Looks up "#key~" (with the key lowercased) in Data\DalderixFTPTranslate.txt. It returns the
-    ''' text between the last "~" before SeqNoL and SeqNoL on that line. For example,
-    ''' "#save~Enregistrer^" with SeqNoL "^" gives "Enregistrer". SeqNoS is returned unchanged when
-    ''' SeqNoL is Nothing or nothing matches. It also sets and creates the data folders, and shows a
+    ''' text between the last "~" before Language and Language on that line. For example,
+    ''' "#save~Enregistrer^" with Language "^" gives "Enregistrer". Key is returned unchanged when
+    ''' Language is Nothing or nothing matches. It also sets and creates the data folders, and shows a
     ''' message and returns Nothing on an exception.
     ''' </summary>
-    Public Function FillerSeqNoAdd(ByVal SeqNoS As String, ByVal SeqNoL As String) As String
+    Public Function Translate(ByVal Key As String, ByVal Language As String) As String
         Dim Shif As String
         Dim j, Sno, Ono As Integer
         Dim Sk1 As String = "                          "
@@ -86,9 +86,9 @@ Module Module1
         Dim S2A, S2B As Integer
         Dim SeqNoString As String
         Try
-            If SeqNoL Is Nothing Then
-                FillerSeqNoAdd = SeqNoS
-                Return FillerSeqNoAdd
+            If Language Is Nothing Then
+                Translate = Key
+                Return Translate
             End If
 
             Dot = System.Text.Encoding.UTF8.GetBytes(vbCr)
@@ -126,7 +126,7 @@ Module Module1
                 System.IO.Directory.CreateDirectory(OpenDataDirData)
             End If
 
-            SeqNoString = SeqNoS.ToLower
+            SeqNoString = Key.ToLower
             Ss2 = "#" & SeqNoString & "~"
 
             Dim file4 As String = OpenDataDirData & "\DalderixFTPTranslate.txt"
@@ -201,26 +201,26 @@ i1:             S3.BaseStream.Seek(Rtr3, IO.SeekOrigin.Begin)
                         S3.BaseStream.Position = ztx + 1
 
                         Shif = S3.ReadLine().ToString()
-                        Sno = Shif.IndexOf(SeqNoL)
+                        Sno = Shif.IndexOf(Language)
 
-                        ' SeqNoL at position 0 of the line is treated as no match.
+                        ' Language at position 0 of the line is treated as no match.
                         If Sno > 0 Then
                             Ono = Shif.LastIndexOf("~", Sno)
                             If Ono > 0 Then
 
                                 SeqNoString = Shif.Substring(Ono + 1, (Sno - Ono) - 1)
                                 S3.Close()
-                                FillerSeqNoAdd = SeqNoString
-                                Return FillerSeqNoAdd
+                                Translate = SeqNoString
+                                Return Translate
                             Else
                                 S3.Close()
-                                FillerSeqNoAdd = SeqNoS
-                                Return FillerSeqNoAdd
+                                Translate = Key
+                                Return Translate
                             End If
                         Else
                             S3.Close()
-                            FillerSeqNoAdd = SeqNoS
-                            Return FillerSeqNoAdd
+                            Translate = Key
+                            Return Translate
                         End If
                     End If
                 Else
@@ -240,8 +240,8 @@ i1:             S3.BaseStream.Seek(Rtr3, IO.SeekOrigin.Begin)
             S3.Close()
 
             List = Nothing
-            FillerSeqNoAdd = SeqNoS
-            Return FillerSeqNoAdd
+            Translate = Key
+            Return Translate
         Catch ex As Exception
             MsgBox(ex.ToString(), , Smes1)
         End Try

@@ -12,7 +12,7 @@ Partial Public Class DalderixClient
         ' FillerSortby1 holds one flag per entry of AryFile1. If it is shorter, it was sized for
         ' an older listing and no selection is valid.
         If AryFile1.Count > FillerSortby1.Length Then
-            FillerAAa = FillerSeqNoAdd("File not selected. Press Enter to select file.", LanguageCode)
+            FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
             MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -35,7 +35,7 @@ Partial Public Class DalderixClient
         Next
 
         If CountTx = 0 Then
-            FillerAAa = FillerSeqNoAdd("File not selected. Press Enter to select file.", LanguageCode)
+            FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
             MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -44,13 +44,13 @@ Partial Public Class DalderixClient
         If NoReg = 2 Then
             ' Reached when NoReg is 2; this stops before the confirmation, so nothing is
             ' downloaded.
-            Filler = FillerSeqNoAdd("The program is expired", LanguageCode)
+            Filler = Translate("The program is expired", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
 
 
-        FillerAAa = FillerSeqNoAdd("Do you want to Download?", LanguageCode)
+        FillerAAa = Translate("Do you want to Download?", LanguageCode)
         MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, Smes1)
         If MsgBoxx = MsgBoxResult.No Then
             Exit Sub
@@ -147,7 +147,7 @@ Partial Public Class DalderixClient
                             ' stay, and the title is restored.
                             If RunEr = 1 Then
                                 ShowWaitCursor1()
-                                Filler = FillerSeqNoAdd("Access is denied", LanguageCode)
+                                Filler = Translate("Access is denied", LanguageCode)
                                 MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
                                 Me.Text = OldName
                                 Exit Sub
@@ -179,14 +179,14 @@ Partial Public Class DalderixClient
             OPenDir(FillerDir)
 
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Transfer successful", LanguageCode)
+            Filler = Translate("Transfer successful", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
 
 
             Me.Text = OldName
         Catch ex2 As Exception
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+            Filler = Translate("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Me.Text = OldName
         End Try
@@ -232,7 +232,7 @@ Serror:
         Dim FillerAAa As String
         Dim FilePassword() As Byte
         If AryFile1.Count > FillerSortby1.Length Then
-            FillerAAa = FillerSeqNoAdd("File not selected. Press Enter to select file.", LanguageCode)
+            FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
             MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -252,11 +252,11 @@ Serror:
         Next
 
         If CountTx = 0 Then
-            FillerAAa = FillerSeqNoAdd("File not selected. Press Enter to select file.", LanguageCode)
+            FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
             MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
-        FillerAAa = FillerSeqNoAdd("Do you want to Delete?", LanguageCode)
+        FillerAAa = Translate("Do you want to Delete?", LanguageCode)
         MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, Smes1)
         If MsgBoxx = MsgBoxResult.No Then
             Exit Sub
@@ -338,7 +338,7 @@ Serror:
                             DeleteFile(Path)
                             If RunEr = 1 Then
                                 ShowWaitCursor1()
-                                Filler = FillerSeqNoAdd("Access is denied", LanguageCode)
+                                Filler = Translate("Access is denied", LanguageCode)
                                 MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
                                 Me.Text = OldName
                                 Exit Sub
@@ -381,12 +381,12 @@ Serror:
 
 
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Transfer successful", LanguageCode)
+            Filler = Translate("Transfer successful", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Me.Text = OldName
         Catch ex2 As Exception
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+            Filler = Translate("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Me.Text = OldName
         End Try
@@ -438,10 +438,10 @@ Serror:
         Panel2.Visible = False
         Panel4.Location = PhotoPoint
         Panel4.Visible = True
-        MenuItem27.Text = FillerSeqNoAdd("Done", LanguageCode)
-        MenuItem36.Text = FillerSeqNoAdd("OK", LanguageCode)
+        MenuItem27.Text = Translate("Done", LanguageCode)
+        MenuItem36.Text = Translate("OK", LanguageCode)
 
-        Label9.Text = FillerSeqNoAdd("New Name", LanguageCode) & "(" & FillerSeqNoAdd("ReName", LanguageCode) & ")"
+        Label9.Text = Translate("New Name", LanguageCode) & "(" & Translate("ReName", LanguageCode) & ")"
 
         TextBox9.Text = Label10.Text
         Menu = MainMenu6
@@ -461,10 +461,10 @@ Serror:
         Panel2.Visible = False
         Panel4.Visible = True
         Panel4.Location = PhotoPoint
-        MenuItem27.Text = FillerSeqNoAdd("Done", LanguageCode)
-        MenuItem36.Text = FillerSeqNoAdd("OK", LanguageCode)
+        MenuItem27.Text = Translate("Done", LanguageCode)
+        MenuItem36.Text = Translate("OK", LanguageCode)
 
-        Label9.Text = FillerSeqNoAdd("New Directory", LanguageCode)
+        Label9.Text = Translate("New Directory", LanguageCode)
 
         Label10.Text = ""
         TextBox9.Text = ("NewDir")
@@ -541,7 +541,7 @@ Serror:
                 RenameFile(DirName, Path)
                 If RunEr = 1 Then
                     ShowWaitCursor1()
-                    Filler = FillerSeqNoAdd("Access is denied", LanguageCode)
+                    Filler = Translate("Access is denied", LanguageCode)
                     MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
                     ' On refusal the edit panel stays open with the typed name.
                     Exit Sub
@@ -556,7 +556,7 @@ Serror:
 
                 If RunEr = 1 Then
                     ShowWaitCursor1()
-                    Filler = FillerSeqNoAdd("Access is denied", LanguageCode)
+                    Filler = Translate("Access is denied", LanguageCode)
                     MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
                     Exit Sub
 
@@ -584,7 +584,7 @@ Serror:
             ShowWaitCursor1()
         Catch ex1 As Exception
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+            Filler = Translate("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Me.Text = OldName
 
@@ -598,7 +598,7 @@ Serror:
         Dim MsgBoxx As Int32
         Dim FillerAAa As String
 
-        FillerAAa = FillerAAa & FillerSeqNoAdd("Do you want to Delete?", LanguageCode)
+        FillerAAa = FillerAAa & Translate("Do you want to Delete?", LanguageCode)
         MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, Smes1)
 
         If MsgBoxx = MsgBoxResult.No Then
@@ -662,7 +662,7 @@ Serror:
             RunEr = 0
             RemoveDirectory(DriveX)
             If RunEr = 1 Then
-                Filler = FillerSeqNoAdd("Access is denied", LanguageCode)
+                Filler = Translate("Access is denied", LanguageCode)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
 
                 ChangDir(DirName2, "")
@@ -696,11 +696,11 @@ Serror:
             LineNOa1 = 1
             InitDraw31()
 
-            Filler = FillerSeqNoAdd("Transfer successful", LanguageCode)
+            Filler = Translate("Transfer successful", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Me.Text = OldName
         Catch ex1 As Exception
-            Filler = FillerSeqNoAdd("Network connect fail", LanguageCode)
+            Filler = Translate("Network connect fail", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Me.Text = OldName
 
@@ -813,13 +813,13 @@ Serror:
     Private Sub MenuItem103_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem103.Click
 
         If Not IO.Directory.Exists(TextBox102.Text) Then
-            Filler = FillerSeqNoAdd("Directory not found", LanguageCode)
+            Filler = Translate("Directory not found", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         Else
 
             If NoReg = 2 Then
-                Filler = FillerSeqNoAdd("The program is expired", LanguageCode)
+                Filler = Translate("The program is expired", LanguageCode)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
                 Exit Sub
 
@@ -919,19 +919,19 @@ Serror:
         TextBox101.Text = "21"
         TextBox103.Text = TextBox3.Text
         TextBox102.Text = OpenDataDirServer
-        MenuItem101.Text = FillerSeqNoAdd("Done", LanguageCode)
-        MenuItem102.Text = FillerSeqNoAdd("Menu", LanguageCode)
-        MenuItem103.Text = FillerSeqNoAdd("Run Server", LanguageCode)
-        MenuItem104.Text = FillerSeqNoAdd("Stop Server", LanguageCode)
-        MenuItem105.Text = FillerSeqNoAdd("Home Directory", LanguageCode)
-        MenuItem106.Text = FillerSeqNoAdd("Done", LanguageCode)
-        MenuItem107.Text = FillerSeqNoAdd("Accept", LanguageCode)
-        Label102.Text = FillerSeqNoAdd("Port", LanguageCode)
-        Label106.Text = FillerSeqNoAdd("User Name", LanguageCode)
-        Label103.Text = FillerSeqNoAdd("Home Directory", LanguageCode)
-        Label104.Text = FillerSeqNoAdd("Allow one connection only", LanguageCode)
-        Label105.Text = FillerSeqNoAdd("Function: download Upload ChangeDirectory", LanguageCode)
-        CheckBox101.Text = FillerSeqNoAdd("anonymous", LanguageCode)
+        MenuItem101.Text = Translate("Done", LanguageCode)
+        MenuItem102.Text = Translate("Menu", LanguageCode)
+        MenuItem103.Text = Translate("Run Server", LanguageCode)
+        MenuItem104.Text = Translate("Stop Server", LanguageCode)
+        MenuItem105.Text = Translate("Home Directory", LanguageCode)
+        MenuItem106.Text = Translate("Done", LanguageCode)
+        MenuItem107.Text = Translate("Accept", LanguageCode)
+        Label102.Text = Translate("Port", LanguageCode)
+        Label106.Text = Translate("User Name", LanguageCode)
+        Label103.Text = Translate("Home Directory", LanguageCode)
+        Label104.Text = Translate("Allow one connection only", LanguageCode)
+        Label105.Text = Translate("Function: download Upload ChangeDirectory", LanguageCode)
+        CheckBox101.Text = Translate("anonymous", LanguageCode)
         MenuItem104.Enabled = False
         Me.Menu = MainMenu101
     End Sub
@@ -964,7 +964,7 @@ Serror:
     ''' </summary>
     Private Sub MenuItem105_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem105.Click, Button4.Click
         If Not IO.Directory.Exists(TextBox102.Text) Then
-            Filler = FillerSeqNoAdd("Directory not found", LanguageCode)
+            Filler = Translate("Directory not found", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
@@ -974,7 +974,7 @@ Serror:
         ListView101.Visible = True
         ListView101.BringToFront()
         ListView101.Columns.Clear()
-        ListView101.Columns.Add(New ColHeader(FillerSeqNoAdd("Home Directory", LanguageCode), 238, HorizontalAlignment.Left, True))
+        ListView101.Columns.Add(New ColHeader(Translate("Home Directory", LanguageCode), 238, HorizontalAlignment.Left, True))
         ListView101.Items.Clear()
         If Not HomeDirectory.Parent Is Nothing Then
             ListView101.Items.Add(HomeDirectory.Parent.FullName)

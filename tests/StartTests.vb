@@ -131,9 +131,9 @@ Public Class StartTests
             Assert.Equal(Language.Value, {F.MenuItem1.Text, F.MenuItem59.Text})
             Assert.Equal({Language.Key}, Expected.Keys.Where(Function(Item) Item.Checked))
         Next
-        Assert.Equal("Password", FillerSeqNoAdd("Password", "(E)"))
-        Assert.Equal("No such text", FillerSeqNoAdd("No such text", "(F)"))
-        Assert.Equal("Done", FillerSeqNoAdd("Done", "(X)"))
+        Assert.Equal("Password", Translate("Password", "(E)"))
+        Assert.Equal("No such text", Translate("No such text", "(F)"))
+        Assert.Equal("Done", Translate("Done", "(X)"))
         F.MenuItem55.PerformClick()
         F.Close()
     End Sub
