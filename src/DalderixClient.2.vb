@@ -20,7 +20,7 @@ Partial Public Class DalderixClient
     ''' Startup: derives the device code, creates the working folders, picks the language, loads the
     ''' saved server settings, then decides between registered, trial and expired.
     ''' </summary>
-    Private Sub smarteActivitiesmain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DalderixClient_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim IDChars(10) As Char
         Dim SSSeq1(20) As Integer
         StartSeqNo = 0
@@ -183,7 +183,7 @@ Partial Public Class DalderixClient
         List1.Clear()
         D1 = New Random
 
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
         Dim RegKey1 As OpenNETCF.Win32.RegistryKey
         Try
             RegKey1 = OpenNETCF.Win32.Registry.CurrentUser.OpenSubKey("Software\DalderixFTP\subkey", False)
@@ -389,57 +389,57 @@ Partial Public Class DalderixClient
     End Sub
 
     ''' <summary>
-    ''' Each language item only sets the language code and reapplies it through CheckS; none of
+    ''' Each language item only sets the language code and reapplies it through ShowLanguage; none of
     ''' these handlers writes the language file.
     ''' </summary>
     Private Sub MenuItem55_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem55.Click
         LanguageCode = "(E)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
 
     Private Sub MenuItem56_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem56.Click
         LanguageCode = "(F)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
 
     Private Sub MenuItem57_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem57.Click
         LanguageCode = "(G)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
 
     Private Sub MenuItem58_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem58.Click
         LanguageCode = "(I)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
 
     Private Sub MenuItem59_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem59.Click
         LanguageCode = "(S)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
 
     Private Sub MenuItem60_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem60.Click
         LanguageCode = "(P)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
 
     Private Sub MenuItem61_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem61.Click
         LanguageCode = "(J)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
 
     Private Sub MenuItem62_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem62.Click
         LanguageCode = "(T)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
 
     Private Sub MenuItem63_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem63.Click
         LanguageCode = "(C)"
-        CheckS(LanguageCode)
+        ShowLanguage(LanguageCode)
     End Sub
     ''' <summary>
     ''' Clears the check mark on all nine language menu items.
     ''' </summary>
-    Function CheckF()
+    Function UncheckLanguages()
         MenuItem55.Checked = False
         MenuItem56.Checked = False
         MenuItem57.Checked = False

@@ -16,8 +16,8 @@ Partial Public Class DalderixClient
 #End Region
 
 #Region "Show Filler Language"
-    Public Function CheckS(ByVal Language As String)
-        CheckF()
+    Public Function ShowLanguage(ByVal Language As String)
+        UncheckLanguages()
         Select Case Language
             Case "(E)"
                 MenuItem55.Checked = True
