@@ -379,9 +379,9 @@ Partial Public Class DalderixClient
             Button2.Size = bbbb
             Button3.Size = bbbb
             WriteIniIP()
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             ThisLine = Translate("trial", LanguageCode)
             Me.Text = ThisLine
             NoReg = 1

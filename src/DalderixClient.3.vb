@@ -51,7 +51,7 @@ Partial Public Class DalderixClient
         Label2.Text = Translate("Port", LanguageCode)
         Label3.Text = Translate("User ID", LanguageCode)
         Label4.Text = Translate("Pass Word", LanguageCode)
-        Smes1 = Translate("Information", LanguageCode)
+        MessageTitle = Translate("Information", LanguageCode)
 
         Select Case Language
             Case "(E)"
@@ -195,9 +195,9 @@ Partial Public Class DalderixClient
             ' intx1 stays 0 when no "f" entry was found, so the user gets "File not found" and the
             ' preview never opens.
             If intx1 = 0 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Filler = Translate("File not found", LanguageCode) & "(" & Translate("Unseleted", LanguageCode) & ")"
-                MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
             Dim st1 As String = stWhole
@@ -221,7 +221,7 @@ Partial Public Class DalderixClient
                 OpenNETCF.Diagnostics.Process.Start(st1)
             End If
 
-            ShowWaitCursor1()
+            HideWaitCursor()
             Dim pnt5 As Point
             pnt5.X = 0
             pnt5.Y = 0
@@ -234,9 +234,9 @@ Partial Public Class DalderixClient
             Tab3 = 8
             Me.Menu = Me.MainMenu5
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Cannot open file", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
 
@@ -413,7 +413,7 @@ Partial Public Class DalderixClient
             Filler = Asc(FillerText1.Substring(LY14, 1))
             If Filler < Asc("0") Or Filler > Asc("9") Then
                 Filler1 = Translate("Only numeric character", LanguageCode)
-                MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
+                MsgBox(Filler1, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
         Next LY14
@@ -421,7 +421,7 @@ Partial Public Class DalderixClient
         ' numerics" message.
         If FillerText1.Length <> 10 Then
             Filler1 = Translate("Only 10 numerics", LanguageCode)
-            MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler1, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         FillerRC = 0
@@ -429,7 +429,7 @@ Partial Public Class DalderixClient
         ' A key equal to OverSeqno is refused before any calculation.
         If FillRegText = OverSeqno Then
             Filler1 = Translate("the registration key was used", LanguageCode)
-            MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler1, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         FillerRC = 0
@@ -517,7 +517,7 @@ Partial Public Class DalderixClient
         End If
         If NoReg = 1 Then
             Filler1 = Translate("Register incorrect", LanguageCode)
-            MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler1, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
@@ -556,13 +556,13 @@ Partial Public Class DalderixClient
             rk1.Close()
             NoReg = 0
             Filler1 = Translate("Register successful", LanguageCode)
-            MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler1, MsgBoxStyle.OkOnly, MessageTitle)
             ' The application exits after a successful registration.
             Application.Exit()
         Catch ex As Exception
             TextBox15.Text = ""
             Filler1 = Translate("Register incorrect", LanguageCode)
-            MsgBox(Filler1, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler1, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
 
     End Sub

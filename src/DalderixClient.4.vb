@@ -231,7 +231,7 @@ Partial Public Class DalderixClient
         Bmp1 = Nothing
         Bmp1 = New Bitmap(448, 128)
         InitDraw3()
-        ShowWaitCursor1()
+        HideWaitCursor()
     End Function
     Private Sub InitDraw3()
         Dim Filler, Filler3, Filler5, Filler6, Filler8, Filler9, FillerS As String
@@ -482,7 +482,7 @@ Partial Public Class DalderixClient
     Private Sub MenuItem11_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
         If NoReg = 2 Then
             Filler = Translate("The program is expired", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         ' A selection array shorter than the listing was not sized for it, so the upload is
@@ -491,7 +491,7 @@ Partial Public Class DalderixClient
             Dim s1 As String
             Dim a2 As Short
             s1 = Translate("File not selected. Press Enter to select file.", LanguageCode)
-            a2 = MsgBox(s1, MsgBoxStyle.OkOnly, Smes1)
+            a2 = MsgBox(s1, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         Dim Filler8 As String
@@ -516,13 +516,13 @@ Partial Public Class DalderixClient
             Dim s1 As String
             Dim a2 As Short
             s1 = Translate("File not selected. Press Enter to select file.", LanguageCode)
-            a2 = MsgBox(s1, MsgBoxStyle.OkOnly, Smes1)
+            a2 = MsgBox(s1, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         Dim Filler7 As String
         Dim Filler10 As Short
         Filler7 = Translate("Do you want to Upload?", LanguageCode)
-        Filler10 = MsgBox(Filler7, MsgBoxStyle.YesNo, Smes1)
+        Filler10 = MsgBox(Filler7, MsgBoxStyle.YesNo, MessageTitle)
         ' A value of 7 means the user answered No.
         If Filler10 = 7 Then Exit Sub
         Dim Filler12 As String
@@ -592,9 +592,9 @@ Partial Public Class DalderixClient
                 End If
             Next
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("The selected file cannot be opened", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             ' Every exit path puts the window title back to what it was before "Sending..".
             Me.Text = Filler6
             Exit Sub
@@ -626,9 +626,9 @@ Partial Public Class DalderixClient
                         RunEr = 0
                         Call UploadFile(Filler13, False)
                         If RunEr = 1 Then
-                            ShowWaitCursor1()
+                            HideWaitCursor()
                             Filler = Translate("Access is denied", LanguageCode)
-                            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                             Me.Text = Filler6
                             Exit Sub
                         End If
@@ -650,14 +650,14 @@ Partial Public Class DalderixClient
             Bmp2 = New Bitmap(448, 128)
             LineNOa1 = 1
             InitDraw31()
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Transfer successful", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Me.Text = Filler6
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Network connect fail", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Me.Text = Filler6
         End Try
     End Sub

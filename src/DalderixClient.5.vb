@@ -119,7 +119,7 @@ Partial Public Class DalderixClient
 
 
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             MessageBox.Show(ex.Message)
             MessageBox.Show("Message from FTP Server was:" & MessageString)
 
@@ -129,7 +129,7 @@ Partial Public Class DalderixClient
 
         End Try
 
-        ShowWaitCursor1()
+        HideWaitCursor()
 
         Return 0
     End Function
@@ -244,7 +244,7 @@ Partial Public Class DalderixClient
 
 
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             MessageBox.Show(ex.Message)
             MessageBox.Show("Message from FTP Server was:" & MessageString)
 
@@ -254,7 +254,7 @@ Partial Public Class DalderixClient
 
         End Try
 
-        ShowWaitCursor1()
+        HideWaitCursor()
 
         Return 0
     End Function
@@ -285,7 +285,7 @@ Partial Public Class DalderixClient
         Dim Stitle As String
 
         Stitle = Translate("Note:The charge for the connection to the network", LanguageCode)
-        i = MsgBox(Stitle, MsgBoxStyle.YesNo, Smes1)
+        i = MsgBox(Stitle, MsgBoxStyle.YesNo, MessageTitle)
         If i = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -313,11 +313,11 @@ Partial Public Class DalderixClient
                     rsp1.Close()
                     req1 = Nothing
                 Catch ex1 As Exception
-                    ShowWaitCursor1()
+                    HideWaitCursor()
                     req = Nothing
                     req1 = Nothing
                     Filler = Translate("Network connect fail", LanguageCode)
-                    MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                    MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                     Exit Sub
                 End Try
             End Try
@@ -388,9 +388,9 @@ Partial Public Class DalderixClient
 
             Tab2 = 18
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Network connect fail", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
 
     End Sub
@@ -666,10 +666,10 @@ Partial Public Class DalderixClient
             End If
 
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
 
             Filler = Translate("Network connect fail", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
 

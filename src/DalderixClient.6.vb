@@ -8,7 +8,7 @@ Partial Public Class DalderixClient
     Private Sub MenuItem113_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem113.Click
         If NoReg = 2 Then
             Filler = Translate("The program is expired", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         Try
@@ -58,11 +58,11 @@ Partial Public Class DalderixClient
             Else
                 LineNOC1 = 0
                 Filler = Translate("File not found", LanguageCode)
-                MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             End If
         Catch ex As Exception
             Filler = Translate("Network connect fail", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
 
     End Sub

@@ -13,7 +13,7 @@ Module Module1
     Public OpenSurveyDataDir As String
     Public OpenDataWrite As String
 
-    Public Smes1 As String
+    Public MessageTitle As String
     Public Hz1 As Integer
     Public Hz2 As Integer
 
@@ -243,7 +243,7 @@ i1:             S3.BaseStream.Seek(Rtr3, IO.SeekOrigin.Begin)
             Translate = Key
             Return Translate
         Catch ex As Exception
-            MsgBox(ex.ToString(), , Smes1)
+            MsgBox(ex.ToString(), , MessageTitle)
         End Try
 
 
@@ -362,7 +362,7 @@ i1:             S3.BaseStream.Seek(Rtr3, IO.SeekOrigin.Begin)
     ''' <summary>
     ''' Restores the default cursor and hides it, undoing ShowWaitCursor.
     ''' </summary>
-    Public Sub ShowWaitCursor1()
+    Public Sub HideWaitCursor()
         System.Windows.Forms.Cursor.Current = Cursors.Default
         System.Windows.Forms.Cursor.Hide()
     End Sub

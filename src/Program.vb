@@ -13,7 +13,7 @@ Partial Public Class DalderixClient
         ' an older listing and no selection is valid.
         If AryFile1.Count > FillerSortby1.Length Then
             FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
-            MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, Smes1)
+            MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
@@ -36,7 +36,7 @@ Partial Public Class DalderixClient
 
         If CountTx = 0 Then
             FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
-            MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, Smes1)
+            MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
@@ -45,13 +45,13 @@ Partial Public Class DalderixClient
             ' Reached when NoReg is 2; this stops before the confirmation, so nothing is
             ' downloaded.
             Filler = Translate("The program is expired", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
 
         FillerAAa = Translate("Do you want to Download?", LanguageCode)
-        MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, Smes1)
+        MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, MessageTitle)
         If MsgBoxx = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -146,9 +146,9 @@ Partial Public Class DalderixClient
                             ' The batch stops at the first refused item. Items already downloaded
                             ' stay, and the title is restored.
                             If RunEr = 1 Then
-                                ShowWaitCursor1()
+                                HideWaitCursor()
                                 Filler = Translate("Access is denied", LanguageCode)
-                                MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                                MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                                 Me.Text = OldName
                                 Exit Sub
 
@@ -165,7 +165,7 @@ Partial Public Class DalderixClient
             Catch ex1 As Exception
                 ' Errors inside the loop show their own message. Only errors outside it reach the
                 ' "Network connect fail" handler below.
-                ShowWaitCursor1()
+                HideWaitCursor()
 
                 MessageBox.Show(ex1.Message)
                 Me.Text = OldName
@@ -178,16 +178,16 @@ Partial Public Class DalderixClient
             ' Runs only when every item succeeded.
             OPenDir(FillerDir)
 
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Transfer successful", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
 
             Me.Text = OldName
         Catch ex2 As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Network connect fail", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Me.Text = OldName
         End Try
 Serror:
@@ -233,7 +233,7 @@ Serror:
         Dim FilePassword() As Byte
         If AryFile1.Count > FillerSortby1.Length Then
             FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
-            MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, Smes1)
+            MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
@@ -253,11 +253,11 @@ Serror:
 
         If CountTx = 0 Then
             FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
-            MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, Smes1)
+            MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         FillerAAa = Translate("Do you want to Delete?", LanguageCode)
-        MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, Smes1)
+        MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, MessageTitle)
         If MsgBoxx = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -337,9 +337,9 @@ Serror:
                             ' and already deleted items stay deleted.
                             DeleteFile(Path)
                             If RunEr = 1 Then
-                                ShowWaitCursor1()
+                                HideWaitCursor()
                                 Filler = Translate("Access is denied", LanguageCode)
-                                MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                                MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                                 Me.Text = OldName
                                 Exit Sub
 
@@ -369,7 +369,7 @@ Serror:
             Catch ex1 As Exception
                 ' ChangDir and the redraw are inside this Try, so their errors show the raw
                 ' message here.
-                ShowWaitCursor1()
+                HideWaitCursor()
 
                 MessageBox.Show(ex1.Message)
                 Me.Text = OldName
@@ -380,14 +380,14 @@ Serror:
             End Try
 
 
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Transfer successful", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Me.Text = OldName
         Catch ex2 As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Network connect fail", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Me.Text = OldName
         End Try
 Serror:
@@ -540,9 +540,9 @@ Serror:
                 RunEr = 0
                 RenameFile(DirName, Path)
                 If RunEr = 1 Then
-                    ShowWaitCursor1()
+                    HideWaitCursor()
                     Filler = Translate("Access is denied", LanguageCode)
-                    MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                    MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                     ' On refusal the edit panel stays open with the typed name.
                     Exit Sub
 
@@ -555,9 +555,9 @@ Serror:
                 CreateDirectory(TextBox9.Text)
 
                 If RunEr = 1 Then
-                    ShowWaitCursor1()
+                    HideWaitCursor()
                     Filler = Translate("Access is denied", LanguageCode)
-                    MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                    MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                     Exit Sub
 
                 End If
@@ -581,11 +581,11 @@ Serror:
             Panel4.Visible = False
             Panel2.Visible = True
             Menu = MainMenu4
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex1 As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Network connect fail", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Me.Text = OldName
 
         End Try
@@ -599,7 +599,7 @@ Serror:
         Dim FillerAAa As String
 
         FillerAAa = FillerAAa & Translate("Do you want to Delete?", LanguageCode)
-        MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, Smes1)
+        MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.YesNo, MessageTitle)
 
         If MsgBoxx = MsgBoxResult.No Then
             Exit Sub
@@ -663,7 +663,7 @@ Serror:
             RemoveDirectory(DriveX)
             If RunEr = 1 Then
                 Filler = Translate("Access is denied", LanguageCode)
-                MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
                 ChangDir(DirName2, "")
                 AryFile1.Sort()
@@ -697,11 +697,11 @@ Serror:
             InitDraw31()
 
             Filler = Translate("Transfer successful", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Me.Text = OldName
         Catch ex1 As Exception
             Filler = Translate("Network connect fail", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Me.Text = OldName
 
         End Try
@@ -814,13 +814,13 @@ Serror:
 
         If Not IO.Directory.Exists(TextBox102.Text) Then
             Filler = Translate("Directory not found", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         Else
 
             If NoReg = 2 Then
                 Filler = Translate("The program is expired", LanguageCode)
-                MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
 
             End If
@@ -876,7 +876,7 @@ Serror:
 
             ListView101.FullRowSelect = True
 
-            ListView101.Columns.Add(New ColHeader(Smes1, 670, HorizontalAlignment.Left, True))
+            ListView101.Columns.Add(New ColHeader(MessageTitle, 670, HorizontalAlignment.Left, True))
 
 
             ListView101.Items.Clear()
@@ -965,7 +965,7 @@ Serror:
     Private Sub MenuItem105_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem105.Click, Button4.Click
         If Not IO.Directory.Exists(TextBox102.Text) Then
             Filler = Translate("Directory not found", LanguageCode)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         Dim HomeDirectory As New IO.DirectoryInfo(TextBox102.Text)
