@@ -165,7 +165,7 @@ Partial Public Class DalderixClient
         ToActive = System.Text.Encoding.UTF8.GetBytes(ThisLine).Length
         Dim Data2(ToActive) As Byte
         Data2 = System.Text.Encoding.UTF8.GetBytes(ThisLine)
-        List1 = FindSequence3A(Data2, 2)
+        List1 = SplitFields(Data2, 2)
         ' Fields are assigned by position: any past the fourth are ignored, and a missing field
         ' leaves its text box unchanged.
         For ii = 0 To List1.Count - 1

@@ -166,7 +166,7 @@ Partial Public Class DalderixClient
             Dim intLength1 As Integer = System.Text.Encoding.UTF8.GetBytes(stWhole).Length
             Dim inByte(intLength1) As Byte
             inByte = System.Text.Encoding.UTF8.GetBytes(stWhole)
-            els = FindSequence3A(inByte, 2)
+            els = SplitFields(inByte, 2)
             If stFirst = "a" Then
                 stWhole = CType(els(3), String)
             Else
@@ -181,7 +181,7 @@ Partial Public Class DalderixClient
             intLength = System.Text.Encoding.UTF8.GetBytes(stEdit).Length
             Dim inByteS(intLength) As Byte
             inByteS = System.Text.Encoding.UTF8.GetBytes(stEdit)
-            liSends = FindSequence3A(inByteS, 2)
+            liSends = SplitFields(inByteS, 2)
             ' The file name comes from the first ^ field of EditFillerText. It counts only when
             ' that field starts with "f", and the "f" is dropped before the name is joined to the
             ' folder.
@@ -578,7 +578,7 @@ Partial Public Class DalderixClient
         sw1.Close()
 
         sw1 = New StreamWriter(OpenDataDirTemp & "\DalderixFTPClentScreenset.txt", False, System.Text.Encoding.UTF8)
-        ' Every field, including the last, is followed by "^". FindSequence3A only returns a field
+        ' Every field, including the last, is followed by "^". SplitFields only returns a field
         ' when it reaches the next delimiter, and a "^" typed inside a field would shift the
         ' fields after it.
         Dim TX8 = TextBox1.Text & "^"
@@ -593,14 +593,14 @@ Partial Public Class DalderixClient
 
 #End Region
 
-#Region "Find Sequence"
+#Region "Split Fields"
     ''' <summary>
-    ''' find special bytes' sequence
+    ''' Splits the bytes into fields at each separator
     ''' </summary>
     ''' <param name="list">Bytes' list</param>
-    ''' <param name="Dot1">1:, 2:^</param>
+    ''' <param name="Separator">1: ",", 2: "^"</param>
     ''' <returns>string arraylist</returns>
-    Public Function FindSequence3A(ByVal list() As Byte, ByVal Dot1 As Short) As ArrayList
+    Public Function SplitFields(ByVal list() As Byte, ByVal Separator As Short) As ArrayList
         Dim ilEnd As Integer
         Dim intx1 As Integer
         Dim intx2 As Integer
@@ -610,10 +610,10 @@ Partial Public Class DalderixClient
         intx3 = list.Length
         ' bytTemp is as long as the input, so a single piece can never overflow it.
         Dim bytTemp(intx3) As Byte
-        FindSequence3A = New ArrayList
-        If Dot1 = 1 Then
+        SplitFields = New ArrayList
+        If Separator = 1 Then
             bytAddr = System.Text.Encoding.UTF8.GetBytes(",")
-        ElseIf Dot1 = 2 Then
+        ElseIf Separator = 2 Then
             bytAddr = System.Text.Encoding.UTF8.GetBytes("^")
         End If
         ilEnd = 0
@@ -622,10 +622,10 @@ Partial Public Class DalderixClient
             If list(intx1) = bytAddr(0) Then
                 If ilEnd = 0 Then
                     st1 = ""
-                    FindSequence3A.Add(st1)
+                    SplitFields.Add(st1)
                 Else
                     st1 = System.Text.Encoding.UTF8.GetString(bytTemp, 0, ilEnd)
-                    FindSequence3A.Add(st1)
+                    SplitFields.Add(st1)
                 End If
                 ilEnd = 0
             Else
@@ -718,7 +718,7 @@ Partial Public Class DalderixClient
     Public Function WriteIniIP()
         If File.Exists(OpenDataDirTemp & "\ClientIPAddressData.txt") = False Then
             Dim objWriter = New System.IO.StreamWriter(OpenDataDirTemp & "\ClientIPAddressData.txt", False, System.Text.Encoding.UTF8)
-            ' The leading comma makes FindSequence3A return an empty first entry. The trailing
+            ' The leading comma makes SplitFields return an empty first entry. The trailing
             ' comma is needed for the last entry to be returned at all.
             objWriter.WriteLine(",ftp.microsoft.com,ftp.apple.com,ftp.mfi.com,192.168.1.5,192.168.1.2,194.71.11.70,159.153.197.71,128.252.19.2,")
             objWriter.Close()

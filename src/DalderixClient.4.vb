@@ -375,7 +375,7 @@ Partial Public Class DalderixClient
         Filler7 = Encoding.UTF8.GetBytes(Filler4).Length
         Dim Filler8(Filler7) As Byte
         Filler8 = Encoding.UTF8.GetBytes(Filler4)
-        FindA1 = FindSequence3A(Filler8, 2)
+        FindA1 = SplitFields(Filler8, 2)
         ' The display string carries a "B" or "W" field in front of the entry, so the entry's type
         ' and name sit at position 1 here.
         Filler5 = FindA1.Item(1)
@@ -393,7 +393,7 @@ Partial Public Class DalderixClient
             Filler7 = Encoding.UTF8.GetBytes(Filler6).Length
             ReDim Filler8(Filler7)
             Filler8 = Encoding.UTF8.GetBytes(Filler6)
-            FindA1 = FindSequence3A(Filler8, 2)
+            FindA1 = SplitFields(Filler8, 2)
             ' A folder name is joined to the current path taken from the parent link. With no
             ' parent link, the listing is the root, so the result is "\" plus the name.
             If Filler4 = "a" Then
@@ -535,7 +535,7 @@ Partial Public Class DalderixClient
             Filler3 = Encoding.UTF8.GetBytes(Filler11).Length
             ReDim Filler9(Filler3)
             Filler9 = Encoding.UTF8.GetBytes(Filler11)
-            A1 = FindSequence3A(Filler9, 2)
+            A1 = SplitFields(Filler9, 2)
             If Filler7 = "a" Then
                 Filler12 = A1.Item(3)
             Else
@@ -550,7 +550,7 @@ Partial Public Class DalderixClient
         Filler3 = Encoding.UTF8.GetBytes(Filler11).Length
         ReDim Filler9(Filler3)
         Filler9 = Encoding.UTF8.GetBytes(Filler11)
-        A1 = FindSequence3A(Filler9, 2)
+        A1 = SplitFields(Filler9, 2)
         If Filler7 = "a" Then
             Filler8 = A1.Item(3)
         Else
@@ -571,7 +571,7 @@ Partial Public Class DalderixClient
                     Filler3 = Encoding.UTF8.GetBytes(Filler11).Length
                     ReDim Filler9(Filler3)
                     Filler9 = Encoding.UTF8.GetBytes(Filler11)
-                    A1 = FindSequence3A(Filler9, 2)
+                    A1 = SplitFields(Filler9, 2)
                     ' Only "f" entries are uploaded. Marked folders and the parent link are
                     ' skipped in both passes.
                     If Filler7 = "f" Then
@@ -609,7 +609,7 @@ Partial Public Class DalderixClient
                     Filler3 = Encoding.UTF8.GetBytes(Filler11).Length
                     ReDim Filler9(Filler3)
                     Filler9 = Encoding.UTF8.GetBytes(Filler11)
-                    A1 = FindSequence3A(Filler9, 2)
+                    A1 = SplitFields(Filler9, 2)
                     If Filler7 = "f" Then
                         ' Filler5 is the 1-based index of the file being sent, and Filler1 is the
                         ' total from the first pass.

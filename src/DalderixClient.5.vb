@@ -81,7 +81,7 @@ Partial Public Class DalderixClient
                         ReDim bFileName(Tot1)
                         bFileName = Encoding.UTF8.GetBytes(strFile)
 
-                        Dr = FindSequence3A(bFileName, 2)
+                        Dr = SplitFields(bFileName, 2)
                         strFileType = Dr(0)
 
                         If strFileType.Substring(0, 1) = "d" Then
@@ -208,7 +208,7 @@ Partial Public Class DalderixClient
                 ReDim bFileName(Tot1)
                 bFileName = Encoding.UTF8.GetBytes(strFile)
 
-                Dr = FindSequence3A(bFileName, 2)
+                Dr = SplitFields(bFileName, 2)
                 strFileType = Dr(0)
 
                 If strFileType.Substring(0, 1) = "d" Then
@@ -590,7 +590,7 @@ Partial Public Class DalderixClient
                 Tot1 = Encoding.UTF8.GetBytes(S2).Length
                 ReDim bFileName(Tot1)
                 bFileName = Encoding.UTF8.GetBytes(S2)
-                D1 = FindSequence3A(bFileName, 2)
+                D1 = SplitFields(bFileName, 2)
                 strupdat = D1(1)
                 If strupdat.Substring(0, 1) = "d" Then
 

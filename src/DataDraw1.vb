@@ -147,7 +147,7 @@ Public Class DataDraw1
                         llTemp = System.Text.Encoding.UTF8.GetBytes(t1).Length
                         Dim t4(llTemp) As Byte
                         t4 = System.Text.Encoding.UTF8.GetBytes(t1)
-                        tgg = FindSequence3A(t4, 2)
+                        tgg = SplitFields(t4, 2)
                         ' When AryFile(0) starts with "a", the directory is its fourth caret
                         ' field. That needs at least four carets, because text after the last one
                         ' is dropped. Otherwise the name is taken from the root.
@@ -171,7 +171,7 @@ Public Class DataDraw1
                         llTemp = System.Text.Encoding.UTF8.GetBytes(t1).Length
                         Dim t4(llTemp) As Byte
                         t4 = System.Text.Encoding.UTF8.GetBytes(t1)
-                        tgg = FindSequence3A(t4, 2)
+                        tgg = SplitFields(t4, 2)
                         If t3 = "a" Then t1 = tgg.Item(3) & "\" & d1 Else t1 = "\" & d1
                         tgg.Clear()
 
@@ -229,7 +229,7 @@ Public Class DataDraw1
                         llTemp = System.Text.Encoding.UTF8.GetBytes(t1).Length
                         Dim t4(llTemp) As Byte
                         t4 = System.Text.Encoding.UTF8.GetBytes(t1)
-                        tgg = FindSequence3A(t4, 2)
+                        tgg = SplitFields(t4, 2)
                         If t3 = "a" Then t1 = tgg.Item(3) & "\" & d1a Else t1 = "\" & d1a
                         tgg.Clear()
                         If System.IO.File.Exists(t1) Then
@@ -322,11 +322,11 @@ Public Class DataDraw1
 
     End Sub
     ''' <summary>
-    ''' Splits UTF-8 bytes on "," (Dot1 = 1) or "^" (Dot1 = 2). Splitting bytes is valid because
+    ''' Splits UTF-8 bytes on "," (Separator = 1) or "^" (Separator = 2). Splitting bytes is valid because
     ''' these ASCII bytes never occur inside multibyte characters. Empty fields become "", and bytes
     ''' after the last separator are dropped: "x^^y^z" gives "x", "", "y".
     ''' </summary>
-    Public Function FindSequence3A(ByVal list() As Byte, ByVal Dot1 As Short) As ArrayList
+    Public Function SplitFields(ByVal list() As Byte, ByVal Separator As Short) As ArrayList
         Dim dot(1) As Byte
 
         Dim llTemp As Integer
@@ -336,9 +336,9 @@ Public Class DataDraw1
         Dim durl As String
         Dim lit As ArrayList = New ArrayList()
 
-        If Dot1 = 1 Then
+        If Separator = 1 Then
             dot = System.Text.Encoding.UTF8.GetBytes(",")
-        ElseIf Dot1 = 2 Then
+        ElseIf Separator = 2 Then
             dot = System.Text.Encoding.UTF8.GetBytes("^")
         End If
         Dim index As Integer = 0

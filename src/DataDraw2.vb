@@ -227,7 +227,7 @@ ByVal uFlags As Integer) As IntPtr
 
                         Dim temp2Bytes(ii) As Byte
                         temp2Bytes = System.Text.Encoding.UTF8.GetBytes(img8)
-                        arrayList2 = FindSequence3A(temp2Bytes, 2)
+                        arrayList2 = SplitFields(temp2Bytes, 2)
 
                         If img9A = "a" Then
                             img8 = arrayList2(3) & "\" & s2a
@@ -341,10 +341,10 @@ ByVal uFlags As Integer) As IntPtr
         g.DrawImage(Bmp2, chords.X, chords.Y)
     End Sub
     ''' <summary>
-    ''' Splits bytes on "," (Dot1 = 1) or "^" (Dot1 = 2) and keeps empty pieces; bytes after the
+    ''' Splits bytes on "," (Separator = 1) or "^" (Separator = 2) and keeps empty pieces; bytes after the
     ''' last separator are not returned. For example, "a^b^^c" gives "a", "b", "".
     ''' </summary>
-    Public Function FindSequence3A(ByVal list() As Byte, ByVal Dot1 As Int16) As ArrayList
+    Public Function SplitFields(ByVal list() As Byte, ByVal Separator As Int16) As ArrayList
 
 
 
@@ -360,9 +360,9 @@ ByVal uFlags As Integer) As IntPtr
 
         Dim value1 As String
 
-        If Dot1 = 1 Then
+        If Separator = 1 Then
             Dot = System.Text.Encoding.UTF8.GetBytes(",")
-        ElseIf Dot1 = 2 Then
+        ElseIf Separator = 2 Then
             Dot = System.Text.Encoding.UTF8.GetBytes("^")
         End If
 
@@ -384,7 +384,7 @@ ByVal uFlags As Integer) As IntPtr
             End If
         Next
 
-        FindSequence3A = arr1
+        SplitFields = arr1
 
 
 

@@ -58,7 +58,7 @@ Partial Public Class DalderixClient
 
         Dim DriveXX As String
         ' The first listing entry decides the remote folder. An entry starting with "a" gives
-        ' Item(3) of its FindSequence3A result; otherwise the root "\" is used.
+        ' Item(3) of its SplitFields result; otherwise the root "\" is used.
         Path = AryFile1(0)
         FillerAAa = Path.Substring(0, 1)
 
@@ -67,7 +67,7 @@ Partial Public Class DalderixClient
         ReDim FilePassword(BlankCheck)
         FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
 
-        ShowResult = FindSequence3A(FilePassword, 2)
+        ShowResult = SplitFields(FilePassword, 2)
         If FillerAAa = "a" Then
 
 
@@ -114,7 +114,7 @@ Partial Public Class DalderixClient
                         ReDim FilePassword(BlankCheck)
                         FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
 
-                        ShowResult = FindSequence3A(FilePassword, 2)
+                        ShowResult = SplitFields(FilePassword, 2)
                         If FillerAAa = "f" Then
 
                             Me.Text = "Load.." & CountFile & "/" & CountFolder
@@ -273,7 +273,7 @@ Serror:
         ReDim FilePassword(BlankCheck)
         FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
 
-        ShowResult = FindSequence3A(FilePassword, 2)
+        ShowResult = SplitFields(FilePassword, 2)
         If FillerAAa = "a" Then
 
 
@@ -315,7 +315,7 @@ Serror:
                         ReDim FilePassword(BlankCheck)
                         FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
 
-                        ShowResult = FindSequence3A(FilePassword, 2)
+                        ShowResult = SplitFields(FilePassword, 2)
 
                         If FillerAAa = "f" Then
 
@@ -413,7 +413,7 @@ Serror:
         Dim FilePassword(BlankCheck) As Byte
         FilePassword = System.Text.Encoding.UTF8.GetBytes(EditFillerText2)
 
-        ShowResult = FindSequence3A(FilePassword, 2)
+        ShowResult = SplitFields(FilePassword, 2)
         EditFillerText2 = ShowResult.Item(0)
         FillerAAa = EditFillerText2.Substring(0, 1)
 
@@ -497,7 +497,7 @@ Serror:
         Dim FilePassword(BlankCheck) As Byte
         FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
 
-        ShowResult = FindSequence3A(FilePassword, 2)
+        ShowResult = SplitFields(FilePassword, 2)
 
 
         If FillerAAa = "a" Then
@@ -617,7 +617,7 @@ Serror:
         Dim FilePassword(BlankCheck) As Byte
         FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
 
-        ShowResult = FindSequence3A(FilePassword, 2)
+        ShowResult = SplitFields(FilePassword, 2)
         ' Removal works only inside a folder; at the root the handler returns without asking the
         ' server.
         If FillerAAa = "a" Then

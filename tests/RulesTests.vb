@@ -6,10 +6,10 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 Public Class RulesTests
     <Fact>
-    Public Sub FindSequence3AKeepsEmptyFieldsAndDropsTextAfterTheLastSeparator()
+    Public Sub SplitFieldsKeepsEmptyFieldsAndDropsTextAfterTheLastSeparator()
         Dim F As DalderixClient = NewClient()
-        Assert.Equal({"a", "", "b"}, F.FindSequence3A(Text.Encoding.UTF8.GetBytes("a^^b^c"), 2).ToArray())
-        Assert.Equal({"", "x", "ü"}, F.FindSequence3A(Text.Encoding.UTF8.GetBytes(",x,ü,"), 1).ToArray())
+        Assert.Equal({"a", "", "b"}, F.SplitFields(Text.Encoding.UTF8.GetBytes("a^^b^c"), 2).ToArray())
+        Assert.Equal({"", "x", "ü"}, F.SplitFields(Text.Encoding.UTF8.GetBytes(",x,ü,"), 1).ToArray())
         F.Close()
     End Sub
 
