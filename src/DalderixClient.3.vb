@@ -639,7 +639,7 @@ Partial Public Class DalderixClient
 
 #Region "Read IP Data"
     ''' <summary>
-    ''' Tab6 is set before ReadTimeData is called. The value 101 goes with the IP address file, 103
+    ''' Tab6 is set before ShowSavedValues is called. The value 101 goes with the IP address file, 103
     ''' with the user ID file and 104 with the password file, and the Enter-key handlers below use
     ''' the same pairs.
     ''' </summary>
@@ -649,7 +649,7 @@ Partial Public Class DalderixClient
         Tab6 = 101
         LIPData = OpenDataDirTemp & "\ClientIPAddressData.txt"
         LsubIniData = "IPAddress"
-        ReadTimeData(LIPData, LsubIniData)
+        ShowSavedValues(LIPData, LsubIniData)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -658,7 +658,7 @@ Partial Public Class DalderixClient
         Tab6 = 103
         LIPData = OpenDataDirTemp & "\ClientUserIDData.txt"
         LsubIniData = "UserID"
-        ReadTimeData(LIPData, LsubIniData)
+        ShowSavedValues(LIPData, LsubIniData)
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -667,7 +667,7 @@ Partial Public Class DalderixClient
         Tab6 = 104
         LIPData = OpenDataDirTemp & "\ClientPasswordData.txt"
         LsubIniData = "Password"
-        ReadTimeData(LIPData, LsubIniData)
+        ShowSavedValues(LIPData, LsubIniData)
     End Sub
 
 #End Region
@@ -681,7 +681,7 @@ Partial Public Class DalderixClient
             Tab6 = 101
             LIPData = OpenDataDirTemp & "\ClientIPAddressData.txt"
             LsubIniData = "IPAddress"
-            ReadTimeData(LIPData, LsubIniData)
+            ShowSavedValues(LIPData, LsubIniData)
         End If
     End Sub
 
@@ -693,7 +693,7 @@ Partial Public Class DalderixClient
             Tab6 = 103
             LIPData = OpenDataDirTemp & "\ClientUserIDData.txt"
             LsubIniData = "UserID"
-            ReadTimeData(LIPData, LsubIniData)
+            ShowSavedValues(LIPData, LsubIniData)
         End If
     End Sub
 
@@ -705,7 +705,7 @@ Partial Public Class DalderixClient
             Tab6 = 104
             LIPData = OpenDataDirTemp & "\ClientPasswordData.txt"
             LsubIniData = "Password"
-            ReadTimeData(LIPData, LsubIniData)
+            ShowSavedValues(LIPData, LsubIniData)
         End If
     End Sub
 #End Region

@@ -9,7 +9,7 @@ Imports DalderixPhotoDll
 Imports System.Math
 Partial Public Class DalderixClient
     Inherits System.Windows.Forms.Form
-    Public Function ReadTimeData(ByVal Strt1 As String, ByVal Strt2 As String)
+    Public Function ShowSavedValues(ByVal Strt1 As String, ByVal Strt2 As String)
         Dim Filler As String
         Dim Filler101 As Font
         Dim Filler4, Filler2, Filler3 As Integer
@@ -178,13 +178,13 @@ Partial Public Class DalderixClient
         P1.X = 0
         P1.Y = 0
         Bmp1 = Nothing
-        ' The 448 by 128 bitmap matches the WideNO and SubWideNO sizes set in InitDraw3.
+        ' The 448 by 128 bitmap matches the WideNO and SubWideNO sizes set in DrawLocalPane.
         Bmp1 = New Bitmap(448, 128)
         LineNOa1 = 1
-        InitDraw3()
+        DrawLocalPane()
         Tab2 = 21
     End Function
-    Public Function OPenDir(ByVal Rs1 As String)
+    Public Function OpenLocalDir(ByVal Rs1 As String)
         ShowWaitCursor()
         FillerDir = Rs1
         AryFile = New ArrayList()
@@ -230,10 +230,10 @@ Partial Public Class DalderixClient
         LineNOa1 = 1
         Bmp1 = Nothing
         Bmp1 = New Bitmap(448, 128)
-        InitDraw3()
+        DrawLocalPane()
         HideWaitCursor()
     End Function
-    Private Sub InitDraw3()
+    Private Sub DrawLocalPane()
         Dim Filler, Filler3, Filler5, Filler6, Filler8, Filler9, FillerS As String
         Dim Filler4 As Integer
         Dim g As Graphics
@@ -383,7 +383,7 @@ Partial Public Class DalderixClient
             Hz1 = UpButtom1
             Hz2 = UpButtom
             LineNOa1 = 2
-            InitDraw3()
+            DrawLocalPane()
             ' The refresh shows the new highlight before the folder is reloaded.
             Me.PictureBox3.Refresh()
             Thread.Sleep(200)
@@ -401,13 +401,13 @@ Partial Public Class DalderixClient
             Else
                 Filler6 = "\" & Filler5.Substring(1)
             End If
-            Call OPenDir(Filler6)
+            Call OpenLocalDir(Filler6)
         Else
             If Filler5.Substring(0, 1) = "a"c Then
                 Hz1 = UpButtom1
                 Hz2 = UpButtom
                 LineNOa1 = 2
-                InitDraw3()
+                DrawLocalPane()
                 Me.PictureBox3.Refresh()
                 Thread.Sleep(200)
                 Filler6 = FindA1.Item(4)
@@ -419,25 +419,25 @@ Partial Public Class DalderixClient
                 Else
                     Filler6 = Filler6.Substring(0, Filler7)
                 End If
-                Call OPenDir(Filler6)
+                Call OpenLocalDir(Filler6)
             Else
                 Hz1 = UpButtom1
                 Hz2 = UpButtom
                 LineNOa1 = 2
-                InitDraw3()
+                DrawLocalPane()
             End If
         End If
     End Sub
     Private Sub VScrollBar1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
-        ' GotNo1 is 1 while InitDraw3 sets the scroll bar itself. This guard keeps that change
-        ' from re-entering InitDraw3 and resetting Countd1.
+        ' GotNo1 is 1 while DrawLocalPane sets the scroll bar itself. This guard keeps that change
+        ' from re-entering DrawLocalPane and resetting Countd1.
         If GotNo1 = 0 Then
             Countd1 = Me.VScrollBar1.Value
             LineNOa1 = 1
-            Call InitDraw3()
+            Call DrawLocalPane()
         End If
     End Sub
-    Public Function WriteUnitData(ByVal Strt1 As String, ByVal Strt2 As String)
+    Public Function AddSavedValue(ByVal Strt1 As String, ByVal Strt2 As String)
         Dim sw As StreamWriter
         Dim sr As StreamReader
         Dim Find1 As String
@@ -637,9 +637,9 @@ Partial Public Class DalderixClient
                     End If
                 End If
             Next
-            ChangDir(Filler12, "")
+            OpenRemoteDir(Filler12, "")
             AryFile1.Sort()
-            ' The second listing is re-sorted and its selections cleared, in the same way OPenDir
+            ' The second listing is re-sorted and its selections cleared, in the same way OpenLocalDir
             ' handles the first.
             ReDim FillerSortby1(0 To AryFile1.Count - 1)
             DataLong = 0
@@ -649,7 +649,7 @@ Partial Public Class DalderixClient
             Bmp2 = Nothing
             Bmp2 = New Bitmap(448, 128)
             LineNOa1 = 1
-            InitDraw31()
+            DrawRemotePane()
             HideWaitCursor()
             Filler = Translate("Transfer successful", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
@@ -670,13 +670,13 @@ Partial Public Class DalderixClient
             FillerSortby(Filler1) = 1
         Next
         LineNOa1 = 1
-        InitDraw3()
+        DrawLocalPane()
         System.Windows.Forms.Cursor.Current = Cursors.Default
     End Sub
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         ' A new array starts all zero, which clears every mark.
         ReDim FillerSortby(0 To AryFile.Count - 1)
         LineNOa1 = 1
-        InitDraw3()
+        DrawLocalPane()
     End Sub
 End Class

@@ -133,7 +133,7 @@ Partial Public Class DalderixClient
 
         Return 0
     End Function
-    Public Function ChangDir(ByVal Sno As String, ByVal Rs1 As String) As Short
+    Public Function OpenRemoteDir(ByVal Sno As String, ByVal Rs1 As String) As Short
         ShowWaitCursor()
 
         Dim Dr As ArrayList
@@ -331,15 +331,15 @@ Partial Public Class DalderixClient
         Run4 = 0
         Try
             If Trim(TextBox1.Text) <> "" Then
-                WriteUnitData(OpenDataDirTemp & "\" & "ClientIPAddressData.txt", Trim(TextBox1.Text))
+                AddSavedValue(OpenDataDirTemp & "\" & "ClientIPAddressData.txt", Trim(TextBox1.Text))
 
             End If
             If Trim(TextBox3.Text) <> "" Then
-                WriteUnitData(OpenDataDirTemp & "\" & "ClientUserIDData.txt", Trim(TextBox3.Text))
+                AddSavedValue(OpenDataDirTemp & "\" & "ClientUserIDData.txt", Trim(TextBox3.Text))
 
             End If
             If Trim(TextBox4.Text) <> "" Then
-                WriteUnitData(OpenDataDirTemp & "\" & "ClientPasswordData.txt", Trim(TextBox4.Text))
+                AddSavedValue(OpenDataDirTemp & "\" & "ClientPasswordData.txt", Trim(TextBox4.Text))
 
             End If
             IpAdd = TextBox1.Text
@@ -362,7 +362,7 @@ Partial Public Class DalderixClient
             Bmp2 = Nothing
             Bmp2 = New Bitmap(448, 128)
             LineNOa1 = 1
-            InitDraw31()
+            DrawRemotePane()
 
             MenuItem20.Text = Translate("Done", LanguageCode)
             MenuItem23.Text = Translate("Menu", LanguageCode)
@@ -394,7 +394,7 @@ Partial Public Class DalderixClient
         End Try
 
     End Sub
-    Private Sub InitDraw31()
+    Private Sub DrawRemotePane()
 
 
         Dim w As Integer
@@ -598,7 +598,7 @@ Partial Public Class DalderixClient
                     Hz1 = UpButtomA1
                     Hz2 = UpButtomA
                     LineNOa1 = 2
-                    InitDraw31()
+                    DrawRemotePane()
                     PictureBox2.Refresh()
                     System.Threading.Thread.Sleep(200)
 
@@ -610,7 +610,7 @@ Partial Public Class DalderixClient
                         strupdat2 = strupdat2 & "\" & strupdat.Substring(1)
                     End If
                     strupdat2 = strupdat2.Replace(vbCr, "")
-                    ChangDir(strupdat2, strupdat.Substring(1))
+                    OpenRemoteDir(strupdat2, strupdat.Substring(1))
                     AryFile1.Sort()
                     ReDim FillerSortby1(AryFile1.Count - 1)
                     DataLong = 0
@@ -627,7 +627,7 @@ Partial Public Class DalderixClient
                     Hz1 = UpButtomA1
                     Hz2 = UpButtomA
                     LineNOa1 = 2
-                    InitDraw31()
+                    DrawRemotePane()
                     PictureBox2.Refresh()
                     System.Threading.Thread.Sleep(200)
 
@@ -640,7 +640,7 @@ Partial Public Class DalderixClient
                         strupdat2 = strupdat2.Substring(0, j)
                     End If
                     strupdat2 = strupdat2.Replace(vbCr, "")
-                    ChangDir(strupdat2, "..")
+                    OpenRemoteDir(strupdat2, "..")
                     AryFile1.Sort()
                     ReDim FillerSortby1(AryFile1.Count - 1)
                     DataLong = 0
@@ -660,7 +660,7 @@ Partial Public Class DalderixClient
 
                 End If
 
-                InitDraw31()
+                DrawRemotePane()
 
 
             End If
@@ -677,7 +677,7 @@ Partial Public Class DalderixClient
         If GotNo1 = 0 Then
             CountdA1 = VScrollBar2.Value
             LineNOa1 = 1
-            InitDraw31()
+            DrawRemotePane()
         End If
     End Sub
 #End Region

@@ -50,7 +50,7 @@ Partial Public Class DalderixClient
                 Bmp2 = Nothing
                 Bmp2 = New Bitmap(448, 128)
                 LineNOa1 = 1
-                InitDraw31()
+                DrawRemotePane()
 
                 Me.Text = Smes
 
@@ -662,7 +662,7 @@ Partial Public Class DalderixClient
                 ServerSocket.Listen(1)
                 SendCommand1("227 Entering Passive Mode (" & ipAddr.ToString.Replace(".", ",") & "," & (ServerPortUse \ 256) & "," & (ServerPortUse Mod 256) & ").", objSocket)
             Case "LIST", "NLST"
-                ' LIST lines take the Unix "ls -l" form that ReadHost and ChangDir parse.
+                ' LIST lines take the Unix "ls -l" form that ReadHost and OpenRemoteDir parse.
                 Dim sList As New StringBuilder
                 For Each Info As IO.FileSystemInfo In New IO.DirectoryInfo(HostDir & DirString).GetFileSystemInfos()
                     Dim sDate As String = Info.LastWriteTime.ToString(If(Info.LastWriteTime > Now.AddMonths(-6), "MMM dd HH:mm", "MMM dd yyyy"), Globalization.CultureInfo.InvariantCulture)

@@ -176,7 +176,7 @@ Partial Public Class DalderixClient
             End Try
 
             ' Runs only when every item succeeded.
-            OPenDir(FillerDir)
+            OpenLocalDir(FillerDir)
 
             HideWaitCursor()
             Filler = Translate("Transfer successful", LanguageCode)
@@ -208,7 +208,7 @@ Serror:
 
         Next
         LineNOa1 = 1
-        InitDraw31()
+        DrawRemotePane()
         Cursor.Current = Cursors.Default
 
 
@@ -219,7 +219,7 @@ Serror:
         ' ReDim without Preserve resets every flag to 0, which clears the selection.
         ReDim FillerSortby1(AryFile1.Count - 1)
         LineNOa1 = 1
-        InitDraw31()
+        DrawRemotePane()
 
 
     End Sub
@@ -353,7 +353,7 @@ Serror:
 
                 ' The listing is reloaded, and the selection array is rebuilt to its new size,
                 ' which clears all selections. The view state is then reset and Bmp2 is redrawn.
-                ChangDir(DriveXX, "")
+                OpenRemoteDir(DriveXX, "")
                 AryFile1.Sort()
                 ReDim FillerSortby1(AryFile1.Count - 1)
                 DataLong = 0
@@ -365,9 +365,9 @@ Serror:
 
 
                 LineNOa1 = 1
-                InitDraw31()
+                DrawRemotePane()
             Catch ex1 As Exception
-                ' ChangDir and the redraw are inside this Try, so their errors show the raw
+                ' OpenRemoteDir and the redraw are inside this Try, so their errors show the raw
                 ' message here.
                 HideWaitCursor()
 
@@ -564,7 +564,7 @@ Serror:
 
             End If
 
-            ChangDir(DriveX, "")
+            OpenRemoteDir(DriveX, "")
             AryFile1.Sort()
             ReDim FillerSortby1(AryFile1.Count - 1)
             DataLong = 0
@@ -576,7 +576,7 @@ Serror:
 
 
             LineNOa1 = 1
-            InitDraw31()
+            DrawRemotePane()
 
             Panel4.Visible = False
             Panel2.Visible = True
@@ -654,7 +654,7 @@ Serror:
         Try
             ' The change with ".." is made before RemoveDirectory; the later calls with "" reload
             ' DirName2.
-            ChangDir(DirName2, "..")
+            OpenRemoteDir(DirName2, "..")
 
             If Run3 = 1 Then
                 DriveX = DriveX.Replace("\", "/")
@@ -665,7 +665,7 @@ Serror:
                 Filler = Translate("Access is denied", LanguageCode)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
-                ChangDir(DirName2, "")
+                OpenRemoteDir(DirName2, "")
                 AryFile1.Sort()
                 ReDim FillerSortby1(AryFile1.Count - 1)
                 DataLong = 0
@@ -677,12 +677,12 @@ Serror:
 
 
                 LineNOa1 = 1
-                InitDraw31()
+                DrawRemotePane()
                 Exit Sub
 
             End If
             Threading.Thread.Sleep(1000)
-            ChangDir(DirName2, "")
+            OpenRemoteDir(DirName2, "")
             AryFile1.Sort()
             ReDim FillerSortby1(AryFile1.Count - 1)
             DataLong = 0
@@ -694,7 +694,7 @@ Serror:
 
 
             LineNOa1 = 1
-            InitDraw31()
+            DrawRemotePane()
 
             Filler = Translate("Transfer successful", LanguageCode)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The program's own FTP server (StartListen) with this program's client members against it, and
 ''' the server screen. The client here logs in through ReadHost and changes folder through
-''' ChangDir, not through the panes: the panes' drawing sets QuantityNO, which both share in one
+''' OpenRemoteDir, not through the panes: the panes' drawing sets QuantityNO, which both share in one
 ''' process.
 ''' </summary>
 Public Class ServerTests
@@ -39,7 +39,7 @@ Public Class ServerTests
         Dim F As DalderixClient = LogIn(S.ServerListPort, "u")
         Assert.Equal("dinner|fone.txt", Listing())
         Assert.Equal(0, Run3)
-        F.ChangDir("\inner", "inner")
+        F.OpenRemoteDir("\inner", "inner")
         Assert.Equal("a..|ftwo.txt", Listing())
         Dim Local As String = NewFolder()
         File.WriteAllText(Path.Combine(Local, "up.txt"), "up")

@@ -32,9 +32,9 @@ Public Class StartTests
         Dim F As DalderixClient = NewClient()
         Dim Saved As String = "Temp/ClientUserIDData.txt"
         File.WriteAllText(Saved, ",admin,anonymous," & vbCrLf)
-        F.WriteUnitData(Saved, "new")
-        F.WriteUnitData(Saved, "anonymous")
-        F.WriteUnitData(Saved, "anonymous")
+        F.AddSavedValue(Saved, "new")
+        F.AddSavedValue(Saved, "anonymous")
+        F.AddSavedValue(Saved, "anonymous")
         Assert.Equal(",anonymous,new,admin,", File.ReadAllLines(Saved)(0))
         F.Button2.PerformClick()
         Assert.Equal({"anonymous", "new", "admin"}, F.ListView1.Items.Cast(Of ListViewItem).Select(Function(Item) Item.Text))
