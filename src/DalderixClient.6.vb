@@ -14,11 +14,11 @@ Partial Public Class DalderixClient
         Try
             LineNOC1 = 1
             RunEr = 0
-            Dim pp As Int16 = ReadRomoteSet(2)
+            Dim pp As Int16 = ReadRemoteSet(2)
 
             Dim p1 As Int16 = pp
 
-            Dim Reco As Boolean = ReTakeRecord(pp)
+            Dim Reco As Boolean = RequestRecord(pp)
 
             If RunEr = 0 Then
                 Dim Smes As String = Me.Text
@@ -523,13 +523,13 @@ Partial Public Class DalderixClient
                             SendUser = SendUser.Replace(vbLf, "")
                             Dim LimitUsers As String = LimitUser.ToUpper
                             If SendUser <> LimitUsers Then
-                                SendCommand1("530 Not logged in.", m_objClientSocket2)
+                                SendReply("530 Not logged in.", m_objClientSocket2)
                                 Exit While
                             End If
                         End If
                     End If
 
-                    ComeCommand(mess1, m_objClientSocket2)
+                    HandleCommand(mess1, m_objClientSocket2)
 
                     If mess1.Length >= 4 Then
                         If mess1.Substring(0, 4) = "TREC" Then
@@ -577,7 +577,7 @@ Partial Public Class DalderixClient
     ''' <summary>
     ''' Sends one reply line to the client.
     ''' </summary>
-    Public Sub SendCommand1(ByVal sText As String, ByVal objSocket As Socket)
+    Public Sub SendReply(ByVal sText As String, ByVal objSocket As Socket)
         Dim data1() As Byte = ASCII.GetBytes(sText & vbCrLf)
         objSocket.Send(data1, data1.Length, 0)
     End Sub
@@ -606,21 +606,21 @@ Partial Public Class DalderixClient
     ''' Accepts the client's data connection on the passive socket, after the 150 reply.
     ''' </summary>
     Private Sub ServerOpenData(ByVal objSocket As Socket)
-        SendCommand1("150 Opening data connection.", objSocket)
+        SendReply("150 Opening data connection.", objSocket)
         ServerSocket1 = ServerSocket.Accept()
         ServerSocket.Close()
     End Sub
 
     Private Sub ServerCloseData(ByVal objSocket As Socket)
         ServerSocket1.Close()
-        SendCommand1("226 Transfer complete.", objSocket)
+        SendReply("226 Transfer complete.", objSocket)
     End Sub
 
     ''' <summary>
     ''' Answers one command line from the client as an FTP server does, within the home folder
     ''' HostDir; DirString is the current folder. An empty line means the client has gone.
     ''' </summary>
-    Public Sub ComeCommand(ByVal sText As String, ByVal objSocket As Socket)
+    Public Sub HandleCommand(ByVal sText As String, ByVal objSocket As Socket)
         If sText = "" Then
             Throw New IO.IOException("Connection closed")
         End If
@@ -638,29 +638,29 @@ Partial Public Class DalderixClient
         Select Case sText
             Case "USER"
                 DirString = "/"
-                SendCommand1("331 User name okay, need password.", objSocket)
+                SendReply("331 User name okay, need password.", objSocket)
             Case "PASS"
-                SendCommand1("230 User logged in.", objSocket)
+                SendReply("230 User logged in.", objSocket)
             Case "SYST"
-                SendCommand1("215 Windows_CE", objSocket)
+                SendReply("215 Windows_CE", objSocket)
             Case "PWD"
-                SendCommand1("257 """ & DirString & """", objSocket)
+                SendReply("257 """ & DirString & """", objSocket)
             Case "CWD", "CDUP"
                 If IO.Directory.Exists(sFile) Then
                     DirString = sPath
-                    SendCommand1("250 Directory changed.", objSocket)
+                    SendReply("250 Directory changed.", objSocket)
                 Else
-                    SendCommand1("550 Directory not found.", objSocket)
+                    SendReply("550 Directory not found.", objSocket)
                 End If
             Case "TYPE", "NOOP"
-                SendCommand1("200 OK.", objSocket)
+                SendReply("200 OK.", objSocket)
             Case "PASV"
                 ServerPortUse = If(ServerPortUse < ServerPortEnd, ServerPortUse + 1, ServerPortstart)
                 Dim ipAddr As IPAddress = CType(objSocket.LocalEndPoint, IPEndPoint).Address
                 ServerSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
                 ServerSocket.Bind(New IPEndPoint(ipAddr, ServerPortUse))
                 ServerSocket.Listen(1)
-                SendCommand1("227 Entering Passive Mode (" & ipAddr.ToString.Replace(".", ",") & "," & (ServerPortUse \ 256) & "," & (ServerPortUse Mod 256) & ").", objSocket)
+                SendReply("227 Entering Passive Mode (" & ipAddr.ToString.Replace(".", ",") & "," & (ServerPortUse \ 256) & "," & (ServerPortUse Mod 256) & ").", objSocket)
             Case "LIST", "NLST"
                 ' LIST lines take the Unix "ls -l" form that ReadHost and OpenRemoteDir parse.
                 Dim sList As New StringBuilder
@@ -683,7 +683,7 @@ Partial Public Class DalderixClient
                     ServerSocket1.Send(IO.File.ReadAllBytes(sFile))
                     ServerCloseData(objSocket)
                 Else
-                    SendCommand1("550 File not found.", objSocket)
+                    SendReply("550 File not found.", objSocket)
                 End If
             Case "STOR"
                 ServerOpenData(objSocket)
@@ -698,18 +698,18 @@ Partial Public Class DalderixClient
                 ServerCloseData(objSocket)
             Case "SIZE"
                 If IO.File.Exists(sFile) Then
-                    SendCommand1("213 " & New IO.FileInfo(sFile).Length, objSocket)
+                    SendReply("213 " & New IO.FileInfo(sFile).Length, objSocket)
                 Else
-                    SendCommand1("550 File not found.", objSocket)
+                    SendReply("550 File not found.", objSocket)
                 End If
             Case "QUIT"
-                SendCommand1("221 Goodbye.", objSocket)
+                SendReply("221 Goodbye.", objSocket)
             Case "TREC"
-                SendCommand1("200 Recording " & sArg & " seconds.", objSocket)
+                SendReply("200 Recording " & sArg & " seconds.", objSocket)
             Case Else
                 ' The server offers download, upload and change of folder only: DELE, RNFR, RNTO,
                 ' MKD, RMD and the rest are refused.
-                SendCommand1("502 Command not implemented.", objSocket)
+                SendReply("502 Command not implemented.", objSocket)
         End Select
     End Sub
 
@@ -718,21 +718,21 @@ Partial Public Class DalderixClient
     ''' written with 10 on first use. SetNo is the setting the caller asks for; the file keeps only
     ''' this one.
     ''' </summary>
-    Public Function ReadRomoteSet(ByVal SetNo As Int16) As Int16
+    Public Function ReadRemoteSet(ByVal SetNo As Int16) As Int16
         If Not IO.File.Exists(OpenDataDirTemp & "\DalderixFTPRemoteSet.txt") Then
             Dim Writer As New IO.StreamWriter(OpenDataDirTemp & "\DalderixFTPRemoteSet.txt", False, System.Text.Encoding.UTF8)
             Writer.WriteLine("10")
             Writer.Close()
         End If
         Dim Reader As New IO.StreamReader(OpenDataDirTemp & "\DalderixFTPRemoteSet.txt", System.Text.Encoding.UTF8)
-        ReadRomoteSet = CShort(Reader.ReadLine())
+        ReadRemoteSet = CShort(Reader.ReadLine())
         Reader.Close()
     End Function
 
     ''' <summary>
     ''' Asks the server to record for iSeconds; a refusal sets RunEr = 1.
     ''' </summary>
-    Public Function ReTakeRecord(ByVal iSeconds As Int16) As Boolean
+    Public Function RequestRecord(ByVal iSeconds As Int16) As Boolean
         SendFileCommand("TREC " & iSeconds, 200)
         Return RunEr = 0
     End Function

@@ -35,7 +35,7 @@ Public Class RulesTests
                 Assert.StartsWith(Exchange(1), Reader.ReadLine())
             Next
         End Using
-        Assert.ThrowsAny(Of IOException)(Sub() S.ComeCommand("", Nothing))
+        Assert.ThrowsAny(Of IOException)(Sub() S.HandleCommand("", Nothing))
         StopServer(S)
     End Sub
 

@@ -71,7 +71,7 @@ Public Class ServerTests
         Dim S As DalderixClient = StartServer(Home, True)
         Dim F As DalderixClient = LogIn(S.ServerListPort, "anyone")
         RunEr = 0
-        Assert.True(F.ReTakeRecord(1))
+        Assert.True(F.RequestRecord(1))
         Assert.True(WaitFor(Function() Directory.GetFiles(Home, "*.wav").Length = 1))
         WaitFor(Function() False, 0.5)
         AryFile1 = New ArrayList
@@ -92,7 +92,7 @@ Public Class ServerTests
         Using Server As New PyFtpd()
             Dim G As DalderixClient = Connect(Server.Port, "u", "p")
             RunEr = 0
-            Assert.False(G.ReTakeRecord(1))
+            Assert.False(G.RequestRecord(1))
             Assert.Equal(1, RunEr)
             G.Close()
         End Using
