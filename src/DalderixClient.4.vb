@@ -523,8 +523,7 @@ Partial Public Class DalderixClient
         Dim Filler10 As Short
         Filler7 = Translate("Do you want to Upload?", LanguageCode)
         Filler10 = MsgBox(Filler7, MsgBoxStyle.YesNo, MessageTitle)
-        ' A value of 7 means the user answered No.
-        If Filler10 = 7 Then Exit Sub
+        If Filler10 = MsgBoxResult.No Then Exit Sub
         Dim Filler12 As String
         ' Filler12 records the folder of the second listing, so that listing can be reloaded once
         ' the upload finishes.
