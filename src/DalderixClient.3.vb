@@ -160,7 +160,7 @@ Partial Public Class DalderixClient
         Try
             ' The selected entry is a ^-separated record. Only an entry starting with "a" supplies
             ' a folder, which is field 3; any other entry leaves the folder empty.
-            Dim stWhole As String = CType(AryFile(0), String)
+            Dim stWhole As String = AryFile(0)
             Dim stFirst As String = stWhole.Substring(0, 1)
             Dim els As New ArrayList
             Dim intLength1 As Integer = System.Text.Encoding.UTF8.GetBytes(stWhole).Length
@@ -168,7 +168,7 @@ Partial Public Class DalderixClient
             inByte = System.Text.Encoding.UTF8.GetBytes(stWhole)
             els = SplitFields(inByte, 2)
             If stFirst = "a" Then
-                stWhole = CType(els(3), String)
+                stWhole = els(3)
             Else
                 stWhole = ""
             End If
@@ -185,7 +185,7 @@ Partial Public Class DalderixClient
             ' The file name comes from the first ^ field of EditFillerText. It counts only when
             ' that field starts with "f", and the "f" is dropped before the name is joined to the
             ' folder.
-            stEdit = CType(liSends(0), String)
+            stEdit = liSends(0)
             stFirst = stEdit.Substring(0, 1)
             If stFirst = "f" Then
                 Dim stSecond As String = stEdit.Substring(1)
@@ -207,7 +207,7 @@ Partial Public Class DalderixClient
                 TextBox6.Visible = False
                 PictureBox4.Visible = True
                 If Not PictureBox4.Image Is Nothing Then PictureBox4.Image.Dispose()
-                PictureBox4.Image = CType(MakeBitmap2(PictureBox4.Width, PictureBox4.Height, stWhole), Bitmap)
+                PictureBox4.Image = MakeBitmap2(PictureBox4.Width, PictureBox4.Height, stWhole)
             ElseIf st1.ToLower.IndexOf(".ini") > 0 Or st1.ToLower.IndexOf(".csv") > 0 Or st1.ToLower.IndexOf(".cfg") > 0 Or st1.ToLower.IndexOf(".log") > 0 Or st1.ToLower.IndexOf(".txt") > 0 Then
                 TextBox6.Visible = True
                 PictureBox4.Visible = False
@@ -254,8 +254,6 @@ Partial Public Class DalderixClient
         End Using
 
         Dim gr As Graphics
-        Dim aa As Short = CType(bgImage.Width, Short)
-
         Dim i1 As Single
         Dim i2 As Single
         ' Tries the width-fit factor first and falls back to the height-fit factor when the scaled

@@ -98,7 +98,7 @@ ByVal uFlags As Integer) As IntPtr
                 ' its old highlight; row Hz2 gets the green fill below.
                 If (LineNOa1 = 2) And (Ss2 = Hz1) And (Hz1 <> Hz2) Then
                     brush1 = New SolidBrush(Color.LemonChiffon)
-                    Smgr.FillRectangle(CType(brush1, Brush), 0, LineSep * s2 + 21, WideNO, LineSep - 1)
+                    Smgr.FillRectangle(brush1, 0, LineSep * s2 + 21, WideNO, LineSep - 1)
 
                 End If
                 Smgr.DrawLine(Sdr, 0, (LineSep * s2) + 20, WideNO, (LineSep * s2) + 20)
@@ -141,7 +141,7 @@ ByVal uFlags As Integer) As IntPtr
                         If (LineNOa1 = 1) Or ((LineNOa1 = 2) And (Ss2 = Hz2)) Then
 
                             brush1 = New SolidBrush(Color.LightGreen)
-                            Smgr.FillRectangle(CType(brush1, Brush), 0, LineSep * s2 + 21, WideNO, LineSep - 1)
+                            Smgr.FillRectangle(brush1, 0, LineSep * s2 + 21, WideNO, LineSep - 1)
                         End If
                     End If
                     ' Draws a pink triangle, with each line one pixel further right and two pixels
@@ -216,7 +216,7 @@ ByVal uFlags As Integer) As IntPtr
 
                         ' When AryFile1(0) starts with "a", its "^"-split must yield at least four
                         ' items for arrayList2(3).
-                        img8 = CType(AryFile1(0), String)
+                        img8 = AryFile1(0)
                         img9A = img8.Substring(0, 1)
 
 
@@ -307,7 +307,7 @@ ByVal uFlags As Integer) As IntPtr
 
         ' Painted after the rows so the header band at y 0 to 19 is redrawn each time;
         ' DisPlayNo1(10) is then written on it in whatever colour TsC last held.
-        Smgr.FillRectangle(CType(brush1, Brush), 0, 0, WideNO, 20)
+        Smgr.FillRectangle(brush1, 0, 0, WideNO, 20)
 
         Smgr.DrawString(DisPlayNo1(10), Fcd, TsC, 0, 1)
 
