@@ -365,10 +365,7 @@ Partial Public Class DalderixClient
                 Me.Text = ThisLine
             End If
             PictureBox1.Image = MakeBitmap6(S1)
-            Dim PPoint As System.Drawing.Point
-            PPoint.X = 0
-            PPoint.Y = 0
-            Panel1.Location = PPoint
+            Panel1.Location = New Point(0, 0)
             Panel1.Visible = True
             ListView1.Visible = False
             ' The three buttons take TextBox1's height and keep their own widths.

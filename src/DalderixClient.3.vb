@@ -222,10 +222,7 @@ Partial Public Class DalderixClient
             End If
 
             HideWaitCursor()
-            Dim pnt5 As Point
-            pnt5.X = 0
-            pnt5.Y = 0
-            Panel5.Location = pnt5
+            Panel5.Location = New Point(0, 0)
             Panel5.Visible = True
             MenuItem16.Text = Translate("Done", LanguageCode)
             Panel2.Visible = False
@@ -300,10 +297,7 @@ Partial Public Class DalderixClient
 
 #Region "Menu Form1 OR Form3"
     Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
-        Dim pnt4 As Point
-        pnt4.X = 0
-        pnt4.Y = 0
-        PanelP2.Location = pnt4
+        PanelP2.Location = New Point(0, 0)
         PanelP2.Visible = True
         MenuItem16.Text = Translate("Done", LanguageCode)
         Panel1.Visible = False
@@ -335,15 +329,10 @@ Partial Public Class DalderixClient
     ''' panel.
     ''' </summary>
     Private Sub MenuItem17_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
-        Dim Filler1 As String = ""
-        Dim Filler2 As String = ""
-        Dim pnt3 As Point
-        pnt3.X = 0
-        pnt3.Y = 0
         Panel1.Visible = False
         Label11.Text = "Folder: " & OpenDataDirData
         Label19.Text = "File: DalderixFTPTranslate.txt"
-        Panel3.Location = pnt3
+        Panel3.Location = New Point(0, 0)
         Panel3.Visible = True
         MenuItem16.Text = Translate("Done", LanguageCode)
         Tab3 = 17
@@ -365,15 +354,12 @@ Partial Public Class DalderixClient
             sw1.Close()
         End If
 
-        Dim pnt4 As Point
         Dim sr1 As New StreamReader(Dirtemp1, System.Text.Encoding.UTF8)
         FillerSt = sr1.ReadLine.ToString
         sr1.Close()
         Label7.Text = FillerSt
         Label6.Text = Translate("Pocket Pc ID", LanguageCode)
-        pnt4.X = 0
-        pnt4.Y = 0
-        PanelP1.Location = pnt4
+        PanelP1.Location = New Point(0, 0)
         PanelP1.Visible = True
         MenuItem7.Text = Translate("Done", LanguageCode)
         MenuItem9.Text = Translate("Submit", LanguageCode)

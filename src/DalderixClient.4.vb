@@ -174,9 +174,6 @@ Partial Public Class DalderixClient
         UpButtom = 0
         Countd1 = 0
         DataSeqNo = 0
-        Dim P1 As System.Drawing.Point
-        P1.X = 0
-        P1.Y = 0
         Bmp1 = Nothing
         ' The 448 by 128 bitmap matches the WideNO and SubWideNO sizes set in DrawLocalPane.
         Bmp1 = New Bitmap(448, 128)

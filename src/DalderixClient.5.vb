@@ -277,9 +277,6 @@ Partial Public Class DalderixClient
 
     Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
         Dim i As Short
-        Dim D1 As Point
-        D1.X = 0
-        D1.Y = 0
 
         Dim sno As Integer
         Dim Stitle As String
@@ -356,9 +353,6 @@ Partial Public Class DalderixClient
             CountdA1 = 0
             DataSeqNo = 0
 
-            D1.X = 0
-            D1.Y = 0
-
             Bmp2 = Nothing
             Bmp2 = New Bitmap(448, 128)
             LineNOa1 = 1
@@ -380,7 +374,7 @@ Partial Public Class DalderixClient
             MenuItem12.Text = Translate("File", LanguageCode)
             MenuItem113.Text = Translate("Record", LanguageCode) + "(" + FillerS3 + ")"
 
-            Panel2.Location = D1
+            Panel2.Location = New Point(0, 0)
             Panel2.Visible = True
             Panel1.Visible = False
 

@@ -403,7 +403,6 @@ Serror:
 
 
         Dim ShowResult As ArrayList
-        Dim PhotoPoint As Point
 
         EditFillerText2 = EditFillerText1
 
@@ -432,11 +431,9 @@ Serror:
         End If
 
 
-        PhotoPoint.X = 0
-        PhotoPoint.Y = 0
 
         Panel2.Visible = False
-        Panel4.Location = PhotoPoint
+        Panel4.Location = New Point(0, 0)
         Panel4.Visible = True
         MenuItem27.Text = Translate("Done", LanguageCode)
         MenuItem36.Text = Translate("OK", LanguageCode)
@@ -453,14 +450,11 @@ Serror:
     End Sub
 
     Private Sub MenuItem32_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem32.Click
-        Dim PhotoPoint As Point
 
-        PhotoPoint.X = 0
-        PhotoPoint.Y = 0
 
         Panel2.Visible = False
         Panel4.Visible = True
-        Panel4.Location = PhotoPoint
+        Panel4.Location = New Point(0, 0)
         MenuItem27.Text = Translate("Done", LanguageCode)
         MenuItem36.Text = Translate("OK", LanguageCode)
 
