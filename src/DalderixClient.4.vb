@@ -169,7 +169,7 @@ Partial Public Class DalderixClient
         AryFile.Sort()
         ' A new selection array is created with every entry unmarked. It must match AryFile.Count,
         ' because the upload refuses a shorter one.
-        ReDim FillerSortby(0 To AryFile.Count - 1)
+        ReDim LocalMarks(0 To AryFile.Count - 1)
         DataLong = 0
         UpButtom = 0
         Countd1 = 0
@@ -219,7 +219,7 @@ Partial Public Class DalderixClient
         ' relies on item 0 being the "a" entry when one exists.
         AryFile.Sort()
         ' A fresh array clears every selection mark whenever the listing changes.
-        ReDim FillerSortby(0 To AryFile.Count - 1)
+        ReDim LocalMarks(0 To AryFile.Count - 1)
         DataLong = 0
         UpButtom = 0
         Countd1 = 0
@@ -259,7 +259,7 @@ Partial Public Class DalderixClient
             Filler = Filler8
             ' Only files show as selected ("S"). A marked folder is drawn like an unmarked one
             ' ("N"), and the upload ignores it.
-            If FillerSortby(Countd1) = 1 Then
+            If LocalMarks(Countd1) = 1 Then
                 If Filler.Substring(0, 1) = "f" Then
                     Filler = Filler & "S"
                 Else
@@ -308,7 +308,7 @@ Partial Public Class DalderixClient
                 Filler9 = Trim(Filler8.Substring(0, Filler8.IndexOf("^")))
                 Filler3 = Trim(Filler8.Substring(0, Filler8.IndexOf("^")))
                 Filler = Filler8
-                If FillerSortby(Countd1 + Filler2) = 1 Then
+                If LocalMarks(Countd1 + Filler2) = 1 Then
                     If Filler.Substring(0, 1) = "f" Then
                         Filler = Filler & "S"
                     Else
@@ -358,10 +358,10 @@ Partial Public Class DalderixClient
         If Filler1 >= AryFile.Count Then Exit Sub
         UpButtom = Filler1
         ' A tap toggles the mark on the tapped entry, whether it is a folder or a file.
-        If FillerSortby(Countd1 + UpButtom) = 0 Then
-            FillerSortby(Countd1 + UpButtom) = 1
+        If LocalMarks(Countd1 + UpButtom) = 0 Then
+            LocalMarks(Countd1 + UpButtom) = 1
         Else
-            FillerSortby(Countd1 + UpButtom) = 0
+            LocalMarks(Countd1 + UpButtom) = 0
         End If
         Dim Filler9 As String
         Filler4 = DisPlayNo(Filler1)
@@ -484,7 +484,7 @@ Partial Public Class DalderixClient
         End If
         ' A selection array shorter than the listing was not sized for it, so the upload is
         ' refused.
-        If AryFile.Count > FillerSortby.Length Then
+        If AryFile.Count > LocalMarks.Length Then
             Dim s1 As String
             Dim a2 As Short
             s1 = Translate("File not selected. Press Enter to select file.", LanguageCode)
@@ -504,7 +504,7 @@ Partial Public Class DalderixClient
         Filler3 = 0
         ' The loop stops at the first marked entry. Filler3 is only a found-or-not flag here.
         For Filler2 = 0 To AryFile.Count - 1
-            If FillerSortby(Filler2) = 1 Then
+            If LocalMarks(Filler2) = 1 Then
                 Filler3 = Filler3 + 1
                 Exit For
             End If
@@ -560,7 +560,7 @@ Partial Public Class DalderixClient
             ' file aborts the whole batch with no partial upload. Filler1 counts the files for the
             ' progress title.
             For Filler2 = 0 To AryFile.Count - 1
-                If FillerSortby(Filler2) = 1 Then
+                If LocalMarks(Filler2) = 1 Then
                     Filler11 = AryFile.Item(Filler2)
                     Filler7 = Filler11.Substring(0, 1)
                     A1 = New ArrayList()
@@ -598,7 +598,7 @@ Partial Public Class DalderixClient
         Try
             Filler5 = 1
             For Filler2 = 0 To AryFile.Count - 1
-                If FillerSortby(Filler2) = 1 Then
+                If LocalMarks(Filler2) = 1 Then
                     Filler11 = AryFile.Item(Filler2)
                     Filler7 = Filler11.Substring(0, 1)
                     A1 = New ArrayList()
@@ -637,7 +637,7 @@ Partial Public Class DalderixClient
             AryFile1.Sort()
             ' The second listing is re-sorted and its selections cleared, in the same way OpenLocalDir
             ' handles the first.
-            ReDim FillerSortby1(0 To AryFile1.Count - 1)
+            ReDim RemoteMarks(0 To AryFile1.Count - 1)
             DataLong = 0
             UpButtomA = 0
             CountdA1 = 0
@@ -660,10 +660,10 @@ Partial Public Class DalderixClient
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         ' Marks every entry. Folders are included, but only files are acted on by the upload.
-        ReDim FillerSortby(0 To AryFile.Count - 1)
+        ReDim LocalMarks(0 To AryFile.Count - 1)
         Dim Filler1 As Integer
         For Filler1 = 0 To AryFile.Count - 1
-            FillerSortby(Filler1) = 1
+            LocalMarks(Filler1) = 1
         Next
         LineNOa1 = 1
         DrawLocalPane()
@@ -671,7 +671,7 @@ Partial Public Class DalderixClient
     End Sub
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         ' A new array starts all zero, which clears every mark.
-        ReDim FillerSortby(0 To AryFile.Count - 1)
+        ReDim LocalMarks(0 To AryFile.Count - 1)
         LineNOa1 = 1
         DrawLocalPane()
     End Sub

@@ -347,7 +347,7 @@ Partial Public Class DalderixClient
                 Exit Sub
             End If
             AryFile1.Sort()
-            ReDim FillerSortby1(AryFile1.Count - 1)
+            ReDim RemoteMarks(AryFile1.Count - 1)
             DataLong = 0
             UpButtomA = 0
             CountdA1 = 0
@@ -427,7 +427,7 @@ Partial Public Class DalderixClient
             Rs = AryFile1(CountdA1)
             Rs2 = Rs
 
-            If FillerSortby1(CountdA1) = 1 Then
+            If RemoteMarks(CountdA1) = 1 Then
                 If Rs2.Substring(0, 1) = "f" Then
                     Rs2 = Rs2 & "S"
                 Else
@@ -491,7 +491,7 @@ Partial Public Class DalderixClient
 
                 Rs2 = Rs
 
-                If FillerSortby1(CountdA1 + H) = 1 Then
+                If RemoteMarks(CountdA1 + H) = 1 Then
                     If Rs2.Substring(0, 1) = "f" Then
                         Rs2 = Rs2 & "S"
                     Else
@@ -561,12 +561,12 @@ Partial Public Class DalderixClient
 
             If CountdA1 + i < AryFile1.Count Then
                 UpButtomA = i
-                If FillerSortby1(CountdA1 + UpButtomA) = 0 Then
+                If RemoteMarks(CountdA1 + UpButtomA) = 0 Then
 
-                    FillerSortby1(CountdA1 + UpButtomA) = 1
+                    RemoteMarks(CountdA1 + UpButtomA) = 1
 
                 Else
-                    FillerSortby1(CountdA1 + UpButtomA) = 0
+                    RemoteMarks(CountdA1 + UpButtomA) = 0
                 End If
 
                 S2 = DisPlayNo1(i)
@@ -606,7 +606,7 @@ Partial Public Class DalderixClient
                     strupdat2 = strupdat2.Replace(vbCr, "")
                     OpenRemoteDir(strupdat2, strupdat.Substring(1))
                     AryFile1.Sort()
-                    ReDim FillerSortby1(AryFile1.Count - 1)
+                    ReDim RemoteMarks(AryFile1.Count - 1)
                     DataLong = 0
                     UpButtomA = 0
                     CountdA1 = 0
@@ -636,7 +636,7 @@ Partial Public Class DalderixClient
                     strupdat2 = strupdat2.Replace(vbCr, "")
                     OpenRemoteDir(strupdat2, "..")
                     AryFile1.Sort()
-                    ReDim FillerSortby1(AryFile1.Count - 1)
+                    ReDim RemoteMarks(AryFile1.Count - 1)
                     DataLong = 0
                     UpButtomA = 0
                     CountdA1 = 0

@@ -42,7 +42,7 @@ Partial Public Class DalderixClient
                     Exit Sub
                 End If
                 AryFile1.Sort()
-                ReDim FillerSortby1(AryFile1.Count - 1)
+                ReDim RemoteMarks(AryFile1.Count - 1)
                 DataLong = 0
                 UpButtomA = 0
                 CountdA1 = 0

@@ -621,7 +621,7 @@ Public Class SYSTEM_POWER_STATUS_EX2
 
     Private TimeT3 As Integer
 
-    Private FillerSortby, FillerSortby1 As Byte()
+    Private LocalMarks, RemoteMarks As Byte()
 
     Private Eclo11 As Short
 

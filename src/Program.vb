@@ -9,9 +9,9 @@ Partial Public Class DalderixClient
         Dim FilePassword() As Byte
 
 
-        ' FillerSortby1 holds one flag per entry of AryFile1. If it is shorter, it was sized for
+        ' RemoteMarks holds one flag per entry of AryFile1. If it is shorter, it was sized for
         ' an older listing and no selection is valid.
-        If AryFile1.Count > FillerSortby1.Length Then
+        If AryFile1.Count > RemoteMarks.Length Then
             FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
             MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
@@ -27,7 +27,7 @@ Partial Public Class DalderixClient
         ' The loop stops at the first selected entry, so CountTx is only 0 or 1 and just tells
         ' whether anything is selected.
         For i = 0 To AryFile1.Count - 1
-            If FillerSortby1(i) = 1 Then
+            If RemoteMarks(i) = 1 Then
                 CountTx = CountTx + 1
                 Exit For
             End If
@@ -87,7 +87,7 @@ Partial Public Class DalderixClient
         ' The first pass counts selected entries starting with "f" to give the total in the title,
         ' e.g. "Load..1/3". Other selected entries are skipped in both passes.
         For i = 0 To AryFile1.Count - 1
-            If FillerSortby1(i) = 1 Then
+            If RemoteMarks(i) = 1 Then
                 Path = AryFile1(i)
                 FillerAAa = Path.Substring(0, 1)
 
@@ -106,7 +106,7 @@ Partial Public Class DalderixClient
             Try
                 CountFile = 1
                 For i = 0 To AryFile1.Count - 1
-                    If FillerSortby1(i) = 1 Then
+                    If RemoteMarks(i) = 1 Then
                         Path = AryFile1(i)
                         FillerAAa = Path.Substring(0, 1)
                         ShowResult = New ArrayList
@@ -201,10 +201,10 @@ Serror:
 
 
         ' ReDim without Preserve gives AryFile1.Count new flags, each then set to 1.
-        ReDim FillerSortby1(AryFile1.Count - 1)
+        ReDim RemoteMarks(AryFile1.Count - 1)
         For i As Int32 = 0 To AryFile1.Count - 1
 
-            FillerSortby1(i) = 1
+            RemoteMarks(i) = 1
 
         Next
         LineNOa1 = 1
@@ -217,7 +217,7 @@ Serror:
     Private Sub MenuItem35_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem35.Click
 
         ' ReDim without Preserve resets every flag to 0, which clears the selection.
-        ReDim FillerSortby1(AryFile1.Count - 1)
+        ReDim RemoteMarks(AryFile1.Count - 1)
         LineNOa1 = 1
         DrawRemotePane()
 
@@ -231,7 +231,7 @@ Serror:
         Dim MsgBoxx As Int16
         Dim FillerAAa As String
         Dim FilePassword() As Byte
-        If AryFile1.Count > FillerSortby1.Length Then
+        If AryFile1.Count > RemoteMarks.Length Then
             FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
             MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
@@ -244,7 +244,7 @@ Serror:
 
         CountTx = 0
         For i = 0 To AryFile1.Count - 1
-            If FillerSortby1(i) = 1 Then
+            If RemoteMarks(i) = 1 Then
                 CountTx = CountTx + 1
                 Exit For
             End If
@@ -288,7 +288,7 @@ Serror:
 
         ShowWaitCursor()
         For i = 0 To AryFile1.Count - 1
-            If FillerSortby1(i) = 1 Then
+            If RemoteMarks(i) = 1 Then
                 Path = AryFile1(i)
                 FillerAAa = Path.Substring(0, 1)
 
@@ -304,7 +304,7 @@ Serror:
             Try
                 CountFile = 1
                 For i = 0 To AryFile1.Count - 1
-                    If FillerSortby1(i) = 1 Then
+                    If RemoteMarks(i) = 1 Then
                         Path = AryFile1(i)
                         FillerAAa = Path.Substring(0, 1)
 
@@ -355,7 +355,7 @@ Serror:
                 ' which clears all selections. The view state is then reset and Bmp2 is redrawn.
                 OpenRemoteDir(DriveXX, "")
                 AryFile1.Sort()
-                ReDim FillerSortby1(AryFile1.Count - 1)
+                ReDim RemoteMarks(AryFile1.Count - 1)
                 DataLong = 0
                 UpButtomA = 0
                 CountdA1 = 0
@@ -560,7 +560,7 @@ Serror:
 
             OpenRemoteDir(DriveX, "")
             AryFile1.Sort()
-            ReDim FillerSortby1(AryFile1.Count - 1)
+            ReDim RemoteMarks(AryFile1.Count - 1)
             DataLong = 0
             UpButtomA = 0
             CountdA1 = 0
@@ -661,7 +661,7 @@ Serror:
 
                 OpenRemoteDir(DirName2, "")
                 AryFile1.Sort()
-                ReDim FillerSortby1(AryFile1.Count - 1)
+                ReDim RemoteMarks(AryFile1.Count - 1)
                 DataLong = 0
                 UpButtomA = 0
                 CountdA1 = 0
@@ -678,7 +678,7 @@ Serror:
             Threading.Thread.Sleep(1000)
             OpenRemoteDir(DirName2, "")
             AryFile1.Sort()
-            ReDim FillerSortby1(AryFile1.Count - 1)
+            ReDim RemoteMarks(AryFile1.Count - 1)
             DataLong = 0
             UpButtomA = 0
             CountdA1 = 0
