@@ -226,9 +226,9 @@ Partial Public Class DalderixClient
             Panel5.Visible = True
             MenuItem16.Text = Translate("Done", LanguageCode)
             Panel2.Visible = False
-            ' Tab3 = 8 tells MenuItem16 to return to Panel2 and MainMenu4 instead of the main
+            ' OpenedBy = 8 tells MenuItem16 to return to Panel2 and MainMenu4 instead of the main
             ' panel.
-            Tab3 = 8
+            OpenedBy = 8
             Me.Menu = Me.MainMenu5
         Catch ex As Exception
             HideWaitCursor()
@@ -301,19 +301,19 @@ Partial Public Class DalderixClient
         PanelP2.Visible = True
         MenuItem16.Text = Translate("Done", LanguageCode)
         Panel1.Visible = False
-        Tab3 = 15
+        OpenedBy = 15
         Me.Menu = Me.MainMenu5
     End Sub
 
     ''' <summary>
-    ''' Shared "Done" handler for the about, translation-file and preview panels. Tab3 records which
+    ''' Shared "Done" handler for the about, translation-file and preview panels. OpenedBy records which
     ''' screen opened the panel, and only 8 (the preview) returns to Panel2.
     ''' </summary>
     Private Sub MenuItem16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
         PanelP2.Visible = False
         Panel3.Visible = False
         Panel5.Visible = False
-        If Tab3 = 8 Then
+        If OpenedBy = 8 Then
             Panel2.Visible = True
             Menu = MainMenu4
         Else
@@ -325,7 +325,7 @@ Partial Public Class DalderixClient
 
 #Region "Menu View File"
     ''' <summary>
-    ''' Shows where the translation text file is kept. Tab3 = 17 sends "Done" back to the main
+    ''' Shows where the translation text file is kept. OpenedBy = 17 sends "Done" back to the main
     ''' panel.
     ''' </summary>
     Private Sub MenuItem17_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
@@ -335,7 +335,7 @@ Partial Public Class DalderixClient
         Panel3.Location = New Point(0, 0)
         Panel3.Visible = True
         MenuItem16.Text = Translate("Done", LanguageCode)
-        Tab3 = 17
+        OpenedBy = 17
         Menu = Me.MainMenu5
         Label11.Focus()
     End Sub
@@ -623,14 +623,14 @@ Partial Public Class DalderixClient
 
 #Region "Read IP Data"
     ''' <summary>
-    ''' Tab6 is set before ShowSavedValues is called. The value 101 goes with the IP address file, 103
+    ''' SavedValuesFor is set before ShowSavedValues is called. The value 101 goes with the IP address file, 103
     ''' with the user ID file and 104 with the password file, and the Enter-key handlers below use
     ''' the same pairs.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim LIPData As String
         Dim LsubIniData As String
-        Tab6 = 101
+        SavedValuesFor = 101
         LIPData = OpenDataDirTemp & "\ClientIPAddressData.txt"
         LsubIniData = "IPAddress"
         ShowSavedValues(LIPData, LsubIniData)
@@ -639,7 +639,7 @@ Partial Public Class DalderixClient
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim LIPData As String
         Dim LsubIniData As String
-        Tab6 = 103
+        SavedValuesFor = 103
         LIPData = OpenDataDirTemp & "\ClientUserIDData.txt"
         LsubIniData = "UserID"
         ShowSavedValues(LIPData, LsubIniData)
@@ -648,7 +648,7 @@ Partial Public Class DalderixClient
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim LIPData As String
         Dim LsubIniData As String
-        Tab6 = 104
+        SavedValuesFor = 104
         LIPData = OpenDataDirTemp & "\ClientPasswordData.txt"
         LsubIniData = "Password"
         ShowSavedValues(LIPData, LsubIniData)
@@ -662,7 +662,7 @@ Partial Public Class DalderixClient
         Dim LsubIniData As String
         ' Enter in this box does the same as Button1.
         If e.KeyCode = Keys.Enter Then
-            Tab6 = 101
+            SavedValuesFor = 101
             LIPData = OpenDataDirTemp & "\ClientIPAddressData.txt"
             LsubIniData = "IPAddress"
             ShowSavedValues(LIPData, LsubIniData)
@@ -674,7 +674,7 @@ Partial Public Class DalderixClient
         Dim LsubIniData As String
         ' Enter in this box does the same as Button2.
         If e.KeyCode = Keys.Enter Then
-            Tab6 = 103
+            SavedValuesFor = 103
             LIPData = OpenDataDirTemp & "\ClientUserIDData.txt"
             LsubIniData = "UserID"
             ShowSavedValues(LIPData, LsubIniData)
@@ -686,7 +686,7 @@ Partial Public Class DalderixClient
         Dim LsubIniData As String
         ' Enter in this box does the same as Button3.
         If e.KeyCode = Keys.Enter Then
-            Tab6 = 104
+            SavedValuesFor = 104
             LIPData = OpenDataDirTemp & "\ClientPasswordData.txt"
             LsubIniData = "Password"
             ShowSavedValues(LIPData, LsubIniData)

@@ -95,9 +95,9 @@ Partial Public Class DalderixClient
         Me.TextBox4.Visible = True
         Me.PictureBox1.Visible = True
         Me.ListView1.Visible = False
-        ' Tab6 selects the text box that regains focus: 101 for TextBox1, 103 for TextBox3, 104
+        ' SavedValuesFor selects the text box that regains focus: 101 for TextBox1, 103 for TextBox3, 104
         ' for TextBox4.
-        Select Case Tab6
+        Select Case SavedValuesFor
             Case 101
                 TextBox1.Focus()
             Case 103
@@ -130,7 +130,7 @@ Partial Public Class DalderixClient
         Me.TextBox4.Visible = True
         Me.PictureBox1.Visible = True
         Me.ListView1.Visible = False
-        Select Case Tab6
+        Select Case SavedValuesFor
             Case 101
                 TextBox1.Text = Me.ListView1.Items(LView1).SubItems(0).Text
                 TextBox1.Focus()

@@ -336,7 +336,7 @@ Partial Public Class DalderixClient
 
     Private Tab2, Tab21 As Integer
 
-    Private Tab3, Tab4, Tab5, Tab6, Tab8, Tab9 As Object
+    Private OpenedBy, Tab4, Tab5, SavedValuesFor, Tab8, Tab9 As Object
 
     Private Dc1 As Integer
 

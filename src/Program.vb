@@ -442,8 +442,8 @@ Serror:
 
         TextBox9.Text = Label10.Text
         Menu = MainMenu6
-        ' Tab3 tells MenuItem36 which action to run: 29 renames, any other value creates a folder.
-        Tab3 = 29
+        ' OpenedBy tells MenuItem36 which action to run: 29 renames, any other value creates a folder.
+        OpenedBy = 29
 
         TextBox9.Focus()
 
@@ -464,8 +464,8 @@ Serror:
         TextBox9.Text = ("NewDir")
 
         Menu = MainMenu6
-        ' See Tab3 = 29 in MenuItem29; 32 falls to the create-folder branch.
-        Tab3 = 32
+        ' See OpenedBy = 29 in MenuItem29; 32 falls to the create-folder branch.
+        OpenedBy = 32
 
         TextBox9.Focus()
     End Sub
@@ -511,7 +511,7 @@ Serror:
 
             ' Label10 holds the old name and TextBox9 the new one, both joined to DriveX with the
             ' same root rule as the download.
-            If Tab3 = 29 Then
+            If OpenedBy = 29 Then
 
                 If DriveX = "\" Then
                     DirName = DriveX & Label10.Text
