@@ -3,10 +3,8 @@ Partial Public Class DalderixClient
 
     Private Sub MenuItem24_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
         Dim i As Int32
-        Dim BlankCheck As Int32
         Dim MsgBoxx As Int16
         Dim FillerAAa As String
-        Dim FilePassword() As Byte
 
 
         ' RemoteMarks holds one flag per entry of AryFile1. If it is shorter, it was sized for
@@ -21,7 +19,7 @@ Partial Public Class DalderixClient
         Dim CountTx As Int32
         Dim Path As String
         Dim LocalName As String
-        Dim ShowResult As ArrayList
+        Dim EntryFields As ArrayList
 
         CountTx = 0
         ' The loop stops at the first selected entry, so CountTx is only 0 or 1 and just tells
@@ -62,16 +60,11 @@ Partial Public Class DalderixClient
         Path = AryFile1(0)
         FillerAAa = Path.Substring(0, 1)
 
-        ShowResult = New ArrayList
-        BlankCheck = System.Text.Encoding.UTF8.GetBytes(Path).Length
-        ReDim FilePassword(BlankCheck)
-        FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
-
-        ShowResult = SplitFields(FilePassword, 2)
+        EntryFields = SplitFields(System.Text.Encoding.UTF8.GetBytes(Path), 2)
         If FillerAAa = "a" Then
 
 
-            DriveXX = ShowResult.Item(3)
+            DriveXX = EntryFields.Item(3)
         Else
             DriveXX = "\"
         End If
@@ -109,16 +102,11 @@ Partial Public Class DalderixClient
                     If RemoteMarks(i) = 1 Then
                         Path = AryFile1(i)
                         FillerAAa = Path.Substring(0, 1)
-                        ShowResult = New ArrayList
-                        BlankCheck = System.Text.Encoding.UTF8.GetBytes(Path).Length
-                        ReDim FilePassword(BlankCheck)
-                        FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
-
-                        ShowResult = SplitFields(FilePassword, 2)
+                        EntryFields = SplitFields(System.Text.Encoding.UTF8.GetBytes(Path), 2)
                         If FillerAAa = "f" Then
 
                             Me.Text = "Load.." & CountFile & "/" & CountFolder
-                            LocalName = ShowResult.Item(0)
+                            LocalName = EntryFields.Item(0)
                             ' Drops the leading type letter, leaving the name.
                             LocalName = LocalName.Substring(1)
 
@@ -227,10 +215,8 @@ Serror:
 
     Private Sub MenuItem26_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
         Dim i As Int32
-        Dim BlankCheck As Int32
         Dim MsgBoxx As Int16
         Dim FillerAAa As String
-        Dim FilePassword() As Byte
         If AryFile1.Count > RemoteMarks.Length Then
             FillerAAa = Translate("File not selected. Press Enter to select file.", LanguageCode)
             MsgBoxx = MsgBox(FillerAAa, MsgBoxStyle.OkOnly, MessageTitle)
@@ -240,7 +226,7 @@ Serror:
         Dim CountTx As Int32
         Dim Path As String
         Dim LocalName As String
-        Dim ShowResult As ArrayList
+        Dim EntryFields As ArrayList
 
         CountTx = 0
         For i = 0 To AryFile1.Count - 1
@@ -267,17 +253,11 @@ Serror:
         Path = AryFile1(0)
         FillerAAa = Path.Substring(0, 1)
 
-        ShowResult = New ArrayList
-        BlankCheck = System.Text.Encoding.UTF8.GetBytes(Path).Length
-
-        ReDim FilePassword(BlankCheck)
-        FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
-
-        ShowResult = SplitFields(FilePassword, 2)
+        EntryFields = SplitFields(System.Text.Encoding.UTF8.GetBytes(Path), 2)
         If FillerAAa = "a" Then
 
 
-            DriveXX = ShowResult.Item(3)
+            DriveXX = EntryFields.Item(3)
         Else
             DriveXX = "\"
         End If
@@ -309,18 +289,12 @@ Serror:
                         FillerAAa = Path.Substring(0, 1)
 
 
-                        ShowResult = New ArrayList
-                        BlankCheck = System.Text.Encoding.UTF8.GetBytes(Path).Length
-
-                        ReDim FilePassword(BlankCheck)
-                        FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
-
-                        ShowResult = SplitFields(FilePassword, 2)
+                        EntryFields = SplitFields(System.Text.Encoding.UTF8.GetBytes(Path), 2)
 
                         If FillerAAa = "f" Then
 
                             Me.Text = "Delete.." & CountFile & "/" & CountFolder
-                            LocalName = ShowResult.Item(0)
+                            LocalName = EntryFields.Item(0)
                             LocalName = LocalName.Substring(1)
 
                             If DriveXX = "\" Then
@@ -402,18 +376,13 @@ Serror:
         Dim LocalName As String
 
 
-        Dim ShowResult As ArrayList
+        Dim EntryFields As ArrayList
 
         EditFillerText2 = EditFillerText1
 
 
-        ShowResult = New ArrayList
-        Dim BlankCheck As Int32 = System.Text.Encoding.UTF8.GetBytes(EditFillerText2).Length
-        Dim FilePassword(BlankCheck) As Byte
-        FilePassword = System.Text.Encoding.UTF8.GetBytes(EditFillerText2)
-
-        ShowResult = SplitFields(FilePassword, 2)
-        EditFillerText2 = ShowResult.Item(0)
+        EntryFields = SplitFields(System.Text.Encoding.UTF8.GetBytes(EditFillerText2), 2)
+        EditFillerText2 = EntryFields.Item(0)
         FillerAAa = EditFillerText2.Substring(0, 1)
 
         ' Only entries starting with "f" can be renamed; other entries leave CountFile at 0 and
@@ -485,17 +454,12 @@ Serror:
         Path = AryFile1(0)
         FillerAAa = Path.Substring(0, 1)
 
-        Dim ShowResult As ArrayList
-        ShowResult = New ArrayList
-        Dim BlankCheck As Int32 = System.Text.Encoding.UTF8.GetBytes(Path).Length
-        Dim FilePassword(BlankCheck) As Byte
-        FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
-
-        ShowResult = SplitFields(FilePassword, 2)
+        Dim EntryFields As ArrayList
+        EntryFields = SplitFields(System.Text.Encoding.UTF8.GetBytes(Path), 2)
 
 
         If FillerAAa = "a" Then
-            DriveX = ShowResult.Item(3)
+            DriveX = EntryFields.Item(3)
         Else
             DriveX = "\"
         End If
@@ -605,19 +569,14 @@ Serror:
         Path = AryFile1(0)
         FillerAAa = Path.Substring(0, 1)
 
-        Dim ShowResult As ArrayList
-        ShowResult = New ArrayList
-        Dim BlankCheck As Int32 = System.Text.Encoding.UTF8.GetBytes(Path).Length
-        Dim FilePassword(BlankCheck) As Byte
-        FilePassword = System.Text.Encoding.UTF8.GetBytes(Path)
-
-        ShowResult = SplitFields(FilePassword, 2)
+        Dim EntryFields As ArrayList
+        EntryFields = SplitFields(System.Text.Encoding.UTF8.GetBytes(Path), 2)
         ' Removal works only inside a folder; at the root the handler returns without asking the
         ' server.
         If FillerAAa = "a" Then
 
 
-            DriveX = ShowResult.Item(3)
+            DriveX = EntryFields.Item(3)
         Else
             DriveX = "\"
             Exit Sub
