@@ -12,10 +12,7 @@ Imports System.Net.Sockets
 Partial Public Class DalderixClient
     Inherits System.Windows.Forms.Form
 
-#Region "Dim Variable"
-#End Region
-
-#Region "Show Filler Language"
+#Region "Show Language"
     Public Function ShowLanguage(ByVal Language As String)
         UncheckLanguages()
         Select Case Language
@@ -150,7 +147,7 @@ Partial Public Class DalderixClient
 
 #End Region
 
-#Region "Prev PhotoPicturebox Bitmap"
+#Region "View File"
     ''' <summary>
     ''' Opens the file picked in the file list. Image files go to PictureBox4, text files go to
     ''' TextBox6, and any other file is passed to the shell. The preview then opens on Panel5.
@@ -295,7 +292,7 @@ Partial Public Class DalderixClient
 
 #End Region
 
-#Region "Menu Form1 OR Form3"
+#Region "About and Done"
     Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
         PanelP2.Location = New Point(0, 0)
         PanelP2.Visible = True
@@ -323,7 +320,7 @@ Partial Public Class DalderixClient
     End Sub
 #End Region
 
-#Region "Menu View File"
+#Region "Translation File"
     ''' <summary>
     ''' Shows where the translation text file is kept. OpenedBy = 17 sends "Done" back to the main
     ''' panel.
@@ -341,7 +338,7 @@ Partial Public Class DalderixClient
     End Sub
 #End Region
 
-#Region "Registr"
+#Region "Register"
     ''' <summary>
     ''' Creates PurchaseEmail.txt with a default first line only if it is missing. After that, the
     ''' file's first line is shown in Label7.
@@ -621,7 +618,7 @@ Partial Public Class DalderixClient
 
 #End Region
 
-#Region "Read IP Data"
+#Region "Saved-Value Lists"
     ''' <summary>
     ''' SavedValuesFor is set before ShowSavedValues is called. The value 101 goes with the IP address file, 103
     ''' with the user ID file and 104 with the password file, and the Enter-key handlers below use

@@ -1,5 +1,6 @@
 ''' <summary>
-''' The FTP client jobs against Debian's pyftpdlib, through the file screen's own handlers.
+''' The FTP client (connect, browse, download, upload, delete, rename, folders) against Debian's
+''' pyftpdlib, through the file screen's own handlers.
 ''' </summary>
 Public Class ClientTests
     <Fact>

@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' The rules the jobs rest on: field splitting, the server's folder rules, and the native memory
+''' The rules under the screens: field splitting, the server's folder rules, and the native memory
 ''' helpers over the coredll stand-in.
 ''' </summary>
 Public Class RulesTests
