@@ -364,7 +364,7 @@ Partial Public Class DalderixClient
                 ThisLine = Translate("DalderixFTP", LanguageCode)
                 Me.Text = ThisLine
             End If
-            PictureBox1.Image = MakeBitmap6(S1)
+            PictureBox1.Image = MakeBlankBitmap(S1)
             Panel1.Location = New Point(0, 0)
             Panel1.Visible = True
             ListView1.Visible = False
@@ -473,7 +473,7 @@ Partial Public Class DalderixClient
     ''' <summary>
     ''' The picture under the main screen's boxes: a blank one of PictureBox1's size.
     ''' </summary>
-    Private Function MakeBitmap6(ByVal S1 As String) As Bitmap
+    Private Function MakeBlankBitmap(ByVal S1 As String) As Bitmap
         Return New Bitmap(PictureBox1.Width, PictureBox1.Height)
     End Function
 #End Region

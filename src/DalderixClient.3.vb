@@ -204,7 +204,7 @@ Partial Public Class DalderixClient
                 TextBox6.Visible = False
                 PictureBox4.Visible = True
                 If Not PictureBox4.Image Is Nothing Then PictureBox4.Image.Dispose()
-                PictureBox4.Image = MakeBitmap2(PictureBox4.Width, PictureBox4.Height, stWhole)
+                PictureBox4.Image = LoadPreviewBitmap(PictureBox4.Width, PictureBox4.Height, stWhole)
             ElseIf st1.ToLower.IndexOf(".ini") > 0 Or st1.ToLower.IndexOf(".csv") > 0 Or st1.ToLower.IndexOf(".cfg") > 0 Or st1.ToLower.IndexOf(".log") > 0 Or st1.ToLower.IndexOf(".txt") > 0 Then
                 TextBox6.Visible = True
                 PictureBox4.Visible = False
@@ -238,7 +238,7 @@ Partial Public Class DalderixClient
 
 #Region "Load Bitmap"
     'loadBitmap
-    Public Function MakeBitmap2(ByVal width As Integer, ByVal height As Integer, ByVal s1 As String) _
+    Public Function LoadPreviewBitmap(ByVal width As Integer, ByVal height As Integer, ByVal s1 As String) _
      As System.Drawing.Bitmap
         ' Scales the image to fit a 240 x 264 area, keeping its aspect ratio, then sizes and
         ' centres PictureBox4 to match. Small images are scaled up as well as down.
